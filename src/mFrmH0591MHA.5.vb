@@ -1,0 +1,608 @@
+Imports System.Math
+Partial Public Class mFrmH0591MHA
+    Inherits System.Windows.Forms.Form
+
+#Region "CSV設定"
+    ''' <summary>
+    ''' CSVデータの格納（データは配列へ）
+    ''' </summary>
+    ''' <param name="intLine">配列の行</param>
+    ''' <param name="intXml">XMLの列</param>
+    ''' <param name="strData">CSVデータ</param>
+    ''' <returns>正常：true、異常：false</returns>
+    ''' <remarks></remarks>
+    Private Function FncFncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
+        '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+        Dim bolReturn As Boolean = True
+        Dim strKName As String = ""
+        Dim intChk As Integer
+        '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+        intChk = 0
+
+        '## 2013.01.15 MOD STA --------------------------------------------------------------------------------------------------
+        If intXml < 90 Then
+            strKName = Trim(gudt項目Data(intXml).strName)
+            ' When intChk is 1, the master, date and total checks run for this column. The value
+            ' checks for 区分, 依託, 税区分, the ネバ columns, 混売案分 and the JAN run regardless.
+            intChk = gudt項目Data(intXml).intCheck
+        End If
+        '## 2013.01.15 MOD END --------------------------------------------------------------------------------------------------
+
+        With gudtURTZ
+            ' Columns with no Case here are ignored, and the row is left unchanged. A row collects
+            ' the results of all its columns, so a check that passes never clears an error set by
+            ' an earlier column.
+            Select Case intXml
+                Case 2  '仕入日付
+                    .Item(intLine).mintSDATE = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        If FncDate_check(.Item(intLine).mintSDATE) = False Then
+                            .Item(intLine).mintERR = 9
+                            ' Each failure appends a comma, the item name and a marker in
+                            ' parentheses, so messages build up in the order columns are stored,
+                            ' for example ",name(DATE),name(C)". Failures in the date, store,
+                            ' register, category and quantity columns set the flag to 9; most
+                            ' other columns use gintERRType.
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(DATE)"
+                        End If
+                    End If
+
+                    ' This tests the row's flag as a whole, so an error left by any earlier column
+                    ' of this row, not only the date check above, stops the copy. If column 9 is
+                    ' stored later for the same row, it overwrites the copied value.
+                    If .Item(intLine).mintERR = 0 Then
+                        If gudt項目Data(9).intFlag = 0 Then  '値飛ばしFlag
+                            .Item(intLine).mintDDATE = .Item(intLine).mintSDATE
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 3  '店コード
+                    .Item(intLine).mintTENPO = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        If FncTenpo_Check(.Item(intLine).mintTENPO) = False Then
+                            .Item(intLine).mintERR = 9
+                            ' The message shows the rejected store code in parentheses.
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintTENPO & ")"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 4  'レジNo
+                    .Item(intLine).mintREGNO = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        ' The register is checked together with the store code already stored on
+                        ' this row, so column 3 must be set before column 4 for this check to use
+                        ' the right store.
+                        If FncRegMF_Check(.Item(intLine).mintTENPO, .Item(intLine).mintREGNO) = False Then
+                            .Item(intLine).mintERR = 9
+                            ' The message shows the rejected register number.
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintREGNO & ")"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 5  '区分
+                    .Item(intLine).mintKUBN = Trim(strData)
+                    ' The value must be 1 or 2. This check runs whatever intChk is.
+                    If .Item(intLine).mintKUBN = 1 Or .Item(intLine).mintKUBN = 2 Then
+                    Else
+                        .Item(intLine).mintERR = 9
+                        .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                    End If
+
+                Case 7  '客コード
+                    .Item(intLine).mlngKYAKU = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        If FncKMF_Check(.Item(intLine).mlngKYAKU) = False Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintTENPO & ")"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 8  '得意先CCD
+                    .Item(intLine).mlngCCD = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        If FncCCD_Check(.Item(intLine).mlngCCD) = False Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintTENPO & ")"
+                        End If
+                    End If
+
+                    ' This runs only while the row is still error free and item 7's skip flag is
+                    ' 0. In that case the customer code stored from column 7 is replaced by the
+                    ' code found through the 得意先CCD lookup, taken from the first result row. If
+                    ' fncGetByCCD returns False, the column 7 value stays.
+                    If .Item(intLine).mintERR = 0 Then
+                        If gudt項目Data(7).intFlag = 0 Then  '値飛ばしFlag
+                            Dim cls顧客名称 As clsKMF.mclsKMF = gobjKMF
+                            ' The company is set before the lookup is called.
+                            cls顧客名称.mintKaisya = gintIni会社
+
+                            If cls顧客名称.fncGetByCCD(gudtURTZ(intLine).mlngCCD) = True Then
+                                gudtURTZ(intLine).mlngKYAKU = cls顧客名称.mudtKMF(0).mlngCD
+                            End If
+
+                            cls顧客名称 = Nothing
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 9  '納品日付
+                    .Item(intLine).mintDDATE = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        If FncDate_check(.Item(intLine).mintDDATE) = False Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(DATE)"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 10  '伝票Ｎｏ
+                    .Item(intLine).mintDENP = Trim(strData)
+
+                Case 11  '行番号
+                    .Item(intLine).mintGYO = Trim(strData)
+
+                Case 13  '担当者
+                    .Item(intLine).mlngTANTO = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        If FncTanto_Check(.Item(intLine).mlngTANTO) = False Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mlngTANTO & ")"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 14  '仕入先
+                    .Item(intLine).mintSIIRE = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        If FncSiire_Check(.Item(intLine).mintSIIRE) = False Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintSIIRE & ")"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 15  'メーカー
+                    .Item(intLine).mintMAKER = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        If FncMaker_Check(.Item(intLine).mintMAKER) = False Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintMAKER & ")"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 16  ' 部門
+                    .Item(intLine).mintBUMON = Trim(strData)
+
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        If FncBumon_Check(.Item(intLine).mintBUMON) = False Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintBUMON & ")"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 18  'ＪＡＮ
+                    .Item(intLine).mlngJAN = Trim(strData)
+                    ' A JAN of 0 or below skips both the JAN check and the product master check.
+                    ' The JAN check runs whatever intChk is; only the product master lookup
+                    ' depends on intChk.
+                    If .Item(intLine).mlngJAN > 0 Then
+                        gobjJan.mlngInJAN = .Item(intLine).mlngJAN
+                        If Not gobjJan.fncＪＡＮ_Chk() Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mlngJAN & ")"
+                        Else
+                            '２．２．商品Ｍ
+                            '項目属性
+                            If intChk = 1 Then
+                                gobjSyohn.mintKaisya = gintIni会社
+                                ' The product lookup takes this row's company and store code, so
+                                ' column 3 must be set before column 18.
+                                gobjSyohn.mintTenpo = .Item(intLine).mintTENPO
+                                gobjSyohn.mlngCd = .Item(intLine).mlngJAN
+
+                                If gobjSyohn.fncSyohn_Check() = False Then
+                                    .Item(intLine).mintERR = gintERRType
+                                    .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mlngJAN & ")"
+                                End If
+                            End If
+                        End If
+                    End If
+
+                Case 19  '数量
+                    .Item(intLine).mintMIX = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        ' This check also takes the store code already stored on this row.
+                        If FncMixMT_Check(.Item(intLine).mintTENPO, .Item(intLine).mintMIX) = False Then
+                            .Item(intLine).mintERR = 9
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintTENPO & ")"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 20  '依託
+                    .Item(intLine).mintITAK = Trim(strData)
+                    ' The value must be 0 or 1. This check runs whatever intChk is.
+                    If .Item(intLine).mintITAK = 0 Or .Item(intLine).mintITAK = 1 Then
+                    Else
+                        .Item(intLine).mintERR = gintERRType
+                        .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                    End If
+
+                Case 21  '特売
+                    .Item(intLine).mintTOKUBAI = Trim(strData)
+
+                Case 22  '税区分(⑯→⑬)
+                    .Item(intLine).mintTAXKUBN = Trim(strData)
+                    '## 2019.03.27 MOD STA --------------------------------------------------------------------------------------------------
+                    If .Item(intLine).mintTAXKUBN = 0 Or .Item(intLine).mintTAXKUBN = 1 Or .Item(intLine).mintTAXKUBN = 2 Or .Item(intLine).mintTAXKUBN = 9 Then
+                        '## 2019.03.27 MOD  END --------------------------------------------------------------------------------------------------
+                    Else
+                        .Item(intLine).mintERR = gintERRType
+                        .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                    End If
+
+                Case 23  '個数
+                    .Item(intLine).mdecKOSU = Trim(strData)
+
+                Case 24  '売上計(10)
+                    .Item(intLine).mdecDKIN = Trim(strData)
+
+                Case 25  '売上消費税
+                    .Item(intLine).mdecDKINS = Trim(strData)
+
+                Case 26  '返品計(16)
+                    .Item(intLine).mdecUKIN = Trim(strData)
+
+                Case 27  '返品消費税
+                    .Item(intLine).mdecUKINS = Trim(strData)
+
+                Case 28  '売上対象計
+                    .Item(intLine).mdecURKIN = Trim(strData)
+
+                Case 29  '売上消費税対象
+                    .Item(intLine).mdecURKINS = Trim(strData)
+
+                Case 30  '売上計
+                    .Item(intLine).mdecDKEI = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        ' Quantity times unit amount must equal the total exactly, with no
+                        ' rounding allowance. With 個数 3 and 売上計(10) 120, 売上計 must be 360, and
+                        ' 359.99 is flagged. The product uses the 個数 and unit amount already
+                        ' stored on this row, so columns 23 and 24 must be set before column 30
+                        ' arrives.
+                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecDKIN = .Item(intLine).mdecDKEI Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 31  '売上消費税計
+                    .Item(intLine).mdecDKEIS = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        ' Same exact-product rule: 個数 times 売上消費税 (column 25, already stored on
+                        ' the row) must equal this total.
+                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecDKINS = .Item(intLine).mdecDKEIS Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 32  '返品計
+                    .Item(intLine).mdecUKEI = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        ' Same exact-product rule: 個数 times 返品計(16) (column 26) must equal this
+                        ' total.
+                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecUKIN = .Item(intLine).mdecUKEI Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 33  '返品消費税計
+                    .Item(intLine).mdecUKEIS = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        ' Same exact-product rule: 個数 times 返品消費税 (column 27) must equal this
+                        ' total.
+                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecUKINS = .Item(intLine).mdecUKEIS Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 34  '売上対象計(22)
+                    .Item(intLine).mdecURKEI = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        ' Same exact-product rule: 個数 times 売上対象計 (column 28) must equal this
+                        ' total.
+                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecURKIN = .Item(intLine).mdecURKEI Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 35  '売上消費税対象計
+                    .Item(intLine).mdecURKEIS = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        ' Same exact-product rule: 個数 times 売上消費税対象 (column 29) must equal this
+                        ' total.
+                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecURKINS = .Item(intLine).mdecURKEIS Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 36  'ネバ区分
+                    .Item(intLine).mintNKUBN = Trim(strData)
+                    ' Only values above 9 are flagged, whatever intChk is.
+                    If .Item(intLine).mintNKUBN > 9 Then
+                        .Item(intLine).mintERR = gintERRType
+                        .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                    End If
+
+                Case 37 'ネバ引
+                    .Item(intLine).mdecNEBK = Trim(strData)
+                    ' A zero discount is always accepted. A nonzero one needs ネバ区分 (column 36,
+                    ' stored earlier on this row) to be 1, 2, 3 or 6.
+                    If .Item(intLine).mdecNEBK = 0 Then
+                    Else
+                        Select Case .Item(intLine).mintNKUBN
+                            Case 1, 2, 3, 6
+                            Case Else
+                                .Item(intLine).mintERR = gintERRType
+                                .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        End Select
+                    End If
+
+                Case 38 'ネバ引消費税
+                    .Item(intLine).mdecNEBKS = Trim(strData)
+                    ' Same rule as ネバ引: zero always passes, and a nonzero value needs ネバ区分 1, 2, 3
+                    ' or 6.
+                    If .Item(intLine).mdecNEBKS = 0 Then
+
+                    Else
+                        Select Case .Item(intLine).mintNKUBN
+                            Case 1, 2, 3, 6
+                            Case Else
+                                .Item(intLine).mintERR = gintERRType
+                                .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        End Select
+                    End If
+
+                Case 39 '正引案分
+                    .Item(intLine).mdecSKEIANBN = Trim(strData)
+                    ' Any 正引案分 value, zero included, is flagged unless ネバ区分 is 6. Unlike ネバ引, a
+                    ' zero here is not exempt.
+                    Select Case .Item(intLine).mintNKUBN
+                        Case 6
+
+                        Case Else
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                    End Select
+
+                Case 40 '混売案分
+                    .Item(intLine).mdecMIXANBN = Trim(strData)
+                    ' This is valid only when the row's 区分 (column 5) is 3. Any value in this
+                    ' column, zero included, is flagged otherwise, and the check runs whatever
+                    ' intChk is.
+                    Select Case .Item(intLine).mintKUBN
+                        Case 3
+                        Case Else
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                    End Select
+
+                Case 41 '消費税案分
+                    .Item(intLine).mdecTAXANBN = Trim(strData)
+
+                Case 42 '帯広店行数(13)
+                    .Item(intLine).mintKYKSO = Trim(strData)
+
+                Case 43 '帯広店行数(15)
+                    .Item(intLine).mintKYKSO1 = Trim(strData)
+
+                Case 44  '処理時間
+                    .Item(intLine).mintUTIME = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        ' The value is compared as a single number read as HHMMSS, so 235959 is
+                        ' the largest accepted value. Anything above it is flagged with the date
+                        ' marker.
+                        If .Item(intLine).mintUTIME > 235959 Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(DATE)"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 53  'ﾒｰｶｰ品番
+                    .Item(intLine).mstrHINBAN = Trim(strData)
+
+                Case 54  '商品分類２
+                    '--------------------------------------------------------------------------
+                    .Item(intLine).mintCOLONO = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        ' The first argument to FncSName_Check differs per classification column
+                        ' (8, 6 and 3 here) and must stay paired with its column.
+                        If FncSName_Check(8, .Item(intLine).mintCOLONO) = False Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintCOLONO & ")"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 55  '商品分類５
+                    .Item(intLine).mintSIZENO = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        If FncSName_Check(6, .Item(intLine).mintSIZENO) = False Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintSIZENO & ")"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 56  '商品分類１
+                    .Item(intLine).mintKISETU = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        If FncSName_Check(3, .Item(intLine).mintKISETU) = False Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintKISETU & ")"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 57  '商品分類３
+                    .Item(intLine).mstrCOLOR = Trim(strData)
+
+                Case 58  '商品分類４
+                    .Item(intLine).mstrSSIZE = Trim(strData)
+
+                Case 60  '物産_上代
+                    .Item(intLine).mdecBUDUMI_P = Trim(strData)
+
+                Case 61  '物産_金額
+                    .Item(intLine).mdecBUDUMI_PKIN = Trim(strData)
+
+                Case 62  '物産_計
+                    .Item(intLine).mdecBUDUMI_PKEI = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        ' Same exact-product rule: 個数 times 物産_金額 (column 61) must equal this
+                        ' total.
+                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecBUDUMI_PKIN = .Item(intLine).mdecBUDUMI_PKEI Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 63  '物産_金額消費税
+                    .Item(intLine).mdecBUDUMI_KIN = Trim(strData)
+
+                Case 64  '物産_消費税計
+                    .Item(intLine).mdecBUDUMI_KEI = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        ' Same exact-product rule: 個数 times 物産_金額消費税 (column 63) must equal this
+                        ' total.
+                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecBUDUMI_KIN = .Item(intLine).mdecBUDUMI_KEI Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 65 'SDシール_上代
+                    .Item(intLine).mdecSDKIN = Trim(strData)
+
+                Case 66 'SDシール_金額
+                    .Item(intLine).mdecSDKINS = Trim(strData)
+
+                Case 67 'SDシール_計
+                    .Item(intLine).mdecSDKEI = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        ' Same exact-product rule: 個数 times SDシール_上代 (column 65) must equal this
+                        ' total.
+                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecSDKIN = .Item(intLine).mdecSDKEI Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        End If
+                    End If
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 68 'SDシール_金額消費税
+                    .Item(intLine).mdecSDKEIS = Trim(strData)
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                    If intChk = 1 Then
+                        ' Same exact-product rule: 個数 times SDシール_金額 (column 66) must equal this
+                        ' total.
+                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecSDKINS = .Item(intLine).mdecSDKEIS Then
+                            .Item(intLine).mintERR = gintERRType
+                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        End If
+                    End If
+
+                    '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
+                Case 90 'エラーフラグ
+                    ' The flag is set from gintERRType without reading the field text.
+                    .Item(intLine).mintERR = gintERRType
+
+                Case 91 'エラー内容
+                    ' The text is appended untrimmed, after the same comma separator the checks
+                    ' use.
+                    .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strData
+
+                Case 92 '更新キー
+                    ' Any value in this column marks the row with 9, and the text itself is not
+                    ' stored.
+                    .Item(intLine).mintERR = 9
+                    '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
+
+                Case 101  '数量
+                    ' Columns 101 to 110 are stored without any check, since intChk is always 0
+                    ' for columns 90 and above.
+                    .Item(intLine).mdecKEI1 = Trim(strData)
+                Case 102
+                    .Item(intLine).mdecKEI2 = Trim(strData)
+                Case 103
+                    .Item(intLine).mdecKEI3 = Trim(strData)
+                Case 104
+                    .Item(intLine).mdecKEI4 = Trim(strData)
+                Case 105
+                    .Item(intLine).mdecKEI5 = Trim(strData)
+                Case 106
+                    .Item(intLine).mdecKEI6 = Trim(strData)
+                Case 107
+                    .Item(intLine).mdecKEI7 = Trim(strData)
+                Case 108
+                    .Item(intLine).mdecKEI8 = Trim(strData)
+                Case 109
+                    .Item(intLine).mdecKEI9 = Trim(strData)
+                Case 110
+                    .Item(intLine).mdecKEI10 = Trim(strData)
+            End Select
+            ' Always True, because nothing in this function changes bolReturn. A failed check is
+            ' reported only through mintERR and mstrErr on the row, so callers must read those
+            ' fields rather than the return value.
+            Return bolReturn
+        End With
+
+    End Function
+#End Region
+
+
+End Class
