@@ -29,90 +29,90 @@ Partial Public Class mFrmH0591MHA
         End If
         '## 2013.01.15 MOD END --------------------------------------------------------------------------------------------------
 
-        With gudtURTZ
+        With gudtURTZ(intLine)
             ' Columns with no Case here are ignored, and the row is left unchanged. A row collects
             ' the results of all its columns, so a check that passes never clears an error set by
             ' an earlier column.
             Select Case intXml
                 Case 2  '仕入日付
-                    .Item(intLine).mintSDATE = Trim(strData)
+                    .mintSDATE = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
-                        If FncDate_check(.Item(intLine).mintSDATE) = False Then
-                            .Item(intLine).mintERR = 9
+                        If FncDate_check(.mintSDATE) = False Then
+                            .mintERR = 9
                             ' Each failure appends a comma, the item name and a marker in
                             ' parentheses, so messages build up in the order columns are stored,
                             ' for example ",name(DATE),name(C)". Failures in the date, store,
                             ' register, category and quantity columns set the flag to 9; most
                             ' other columns use gintERRType.
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(DATE)"
+                            .mstrErr = .mstrErr & "," & strKName & "(DATE)"
                         End If
                     End If
 
                     ' This tests the row's flag as a whole, so an error left by any earlier column
                     ' of this row, not only the date check above, stops the copy. If column 9 is
                     ' stored later for the same row, it overwrites the copied value.
-                    If .Item(intLine).mintERR = 0 Then
+                    If .mintERR = 0 Then
                         If gudt項目Data(9).intFlag = 0 Then  '値飛ばしFlag
-                            .Item(intLine).mintDDATE = .Item(intLine).mintSDATE
+                            .mintDDATE = .mintSDATE
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 3  '店コード
-                    .Item(intLine).mintTENPO = Trim(strData)
+                    .mintTENPO = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
-                        If FncTenpo_Check(.Item(intLine).mintTENPO) = False Then
-                            .Item(intLine).mintERR = 9
+                        If FncTenpo_Check(.mintTENPO) = False Then
+                            .mintERR = 9
                             ' The message shows the rejected store code in parentheses.
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintTENPO & ")"
+                            .mstrErr = .mstrErr & "," & strKName & "(" & .mintTENPO & ")"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 4  'レジNo
-                    .Item(intLine).mintREGNO = Trim(strData)
+                    .mintREGNO = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
                         ' The register is checked together with the store code already stored on
                         ' this row, so column 3 must be set before column 4 for this check to use
                         ' the right store.
-                        If FncRegMF_Check(.Item(intLine).mintTENPO, .Item(intLine).mintREGNO) = False Then
-                            .Item(intLine).mintERR = 9
+                        If FncRegMF_Check(.mintTENPO, .mintREGNO) = False Then
+                            .mintERR = 9
                             ' The message shows the rejected register number.
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintREGNO & ")"
+                            .mstrErr = .mstrErr & "," & strKName & "(" & .mintREGNO & ")"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 5  '区分
-                    .Item(intLine).mintKUBN = Trim(strData)
+                    .mintKUBN = Trim(strData)
                     ' The value must be 1 or 2. This check runs whatever intChk is.
-                    If .Item(intLine).mintKUBN = 1 Or .Item(intLine).mintKUBN = 2 Then
+                    If .mintKUBN = 1 Or .mintKUBN = 2 Then
                     Else
-                        .Item(intLine).mintERR = 9
-                        .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        .mintERR = 9
+                        .mstrErr = .mstrErr & "," & strKName & "(C)"
                     End If
 
                 Case 7  '客コード
-                    .Item(intLine).mlngKYAKU = Trim(strData)
+                    .mlngKYAKU = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
-                        If FncKMF_Check(.Item(intLine).mlngKYAKU) = False Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintTENPO & ")"
+                        If FncKMF_Check(.mlngKYAKU) = False Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(" & .mintTENPO & ")"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 8  '得意先CCD
-                    .Item(intLine).mlngCCD = Trim(strData)
+                    .mlngCCD = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
-                        If FncCCD_Check(.Item(intLine).mlngCCD) = False Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintTENPO & ")"
+                        If FncCCD_Check(.mlngCCD) = False Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(" & .mintTENPO & ")"
                         End If
                     End If
 
@@ -120,7 +120,7 @@ Partial Public Class mFrmH0591MHA
                     ' 0. In that case the customer code stored from column 7 is replaced by the
                     ' code found through the 得意先CCD lookup, taken from the first result row. If
                     ' fncGetByCCD returns False, the column 7 value stays.
-                    If .Item(intLine).mintERR = 0 Then
+                    If .mintERR = 0 Then
                         If gudt項目Data(7).intFlag = 0 Then  '値飛ばしFlag
                             Dim cls顧客名称 As clsKMF.mclsKMF = gobjKMF
                             ' The company is set before the lookup is called.
@@ -136,77 +136,77 @@ Partial Public Class mFrmH0591MHA
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 9  '納品日付
-                    .Item(intLine).mintDDATE = Trim(strData)
+                    .mintDDATE = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
-                        If FncDate_check(.Item(intLine).mintDDATE) = False Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(DATE)"
+                        If FncDate_check(.mintDDATE) = False Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(DATE)"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 10  '伝票Ｎｏ
-                    .Item(intLine).mintDENP = Trim(strData)
+                    .mintDENP = Trim(strData)
 
                 Case 11  '行番号
-                    .Item(intLine).mintGYO = Trim(strData)
+                    .mintGYO = Trim(strData)
 
                 Case 13  '担当者
-                    .Item(intLine).mlngTANTO = Trim(strData)
+                    .mlngTANTO = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
-                        If FncTanto_Check(.Item(intLine).mlngTANTO) = False Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mlngTANTO & ")"
+                        If FncTanto_Check(.mlngTANTO) = False Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(" & .mlngTANTO & ")"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 14  '仕入先
-                    .Item(intLine).mintSIIRE = Trim(strData)
+                    .mintSIIRE = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
-                        If FncSiire_Check(.Item(intLine).mintSIIRE) = False Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintSIIRE & ")"
+                        If FncSiire_Check(.mintSIIRE) = False Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(" & .mintSIIRE & ")"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 15  'メーカー
-                    .Item(intLine).mintMAKER = Trim(strData)
+                    .mintMAKER = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
-                        If FncMaker_Check(.Item(intLine).mintMAKER) = False Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintMAKER & ")"
+                        If FncMaker_Check(.mintMAKER) = False Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(" & .mintMAKER & ")"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 16  ' 部門
-                    .Item(intLine).mintBUMON = Trim(strData)
+                    .mintBUMON = Trim(strData)
 
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
-                        If FncBumon_Check(.Item(intLine).mintBUMON) = False Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintBUMON & ")"
+                        If FncBumon_Check(.mintBUMON) = False Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(" & .mintBUMON & ")"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 18  'ＪＡＮ
-                    .Item(intLine).mlngJAN = Trim(strData)
+                    .mlngJAN = Trim(strData)
                     ' A JAN of 0 or below skips both the JAN check and the product master check.
                     ' The JAN check runs whatever intChk is; only the product master lookup
                     ' depends on intChk.
-                    If .Item(intLine).mlngJAN > 0 Then
-                        gobjJan.mlngInJAN = .Item(intLine).mlngJAN
+                    If .mlngJAN > 0 Then
+                        gobjJan.mlngInJAN = .mlngJAN
                         If Not gobjJan.fncＪＡＮ_Chk() Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mlngJAN & ")"
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(" & .mlngJAN & ")"
                         Else
                             '２．２．商品Ｍ
                             '項目属性
@@ -214,74 +214,74 @@ Partial Public Class mFrmH0591MHA
                                 gobjSyohn.mintKaisya = gintIni会社
                                 ' The product lookup takes this row's company and store code, so
                                 ' column 3 must be set before column 18.
-                                gobjSyohn.mintTenpo = .Item(intLine).mintTENPO
-                                gobjSyohn.mlngCd = .Item(intLine).mlngJAN
+                                gobjSyohn.mintTenpo = .mintTENPO
+                                gobjSyohn.mlngCd = .mlngJAN
 
                                 If gobjSyohn.fncSyohn_Check() = False Then
-                                    .Item(intLine).mintERR = gintERRType
-                                    .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mlngJAN & ")"
+                                    .mintERR = gintERRType
+                                    .mstrErr = .mstrErr & "," & strKName & "(" & .mlngJAN & ")"
                                 End If
                             End If
                         End If
                     End If
 
                 Case 19  '数量
-                    .Item(intLine).mintMIX = Trim(strData)
+                    .mintMIX = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
                         ' This check also takes the store code already stored on this row.
-                        If FncMixMT_Check(.Item(intLine).mintTENPO, .Item(intLine).mintMIX) = False Then
-                            .Item(intLine).mintERR = 9
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintTENPO & ")"
+                        If FncMixMT_Check(.mintTENPO, .mintMIX) = False Then
+                            .mintERR = 9
+                            .mstrErr = .mstrErr & "," & strKName & "(" & .mintTENPO & ")"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 20  '依託
-                    .Item(intLine).mintITAK = Trim(strData)
+                    .mintITAK = Trim(strData)
                     ' The value must be 0 or 1. This check runs whatever intChk is.
-                    If .Item(intLine).mintITAK = 0 Or .Item(intLine).mintITAK = 1 Then
+                    If .mintITAK = 0 Or .mintITAK = 1 Then
                     Else
-                        .Item(intLine).mintERR = gintERRType
-                        .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        .mintERR = gintERRType
+                        .mstrErr = .mstrErr & "," & strKName & "(C)"
                     End If
 
                 Case 21  '特売
-                    .Item(intLine).mintTOKUBAI = Trim(strData)
+                    .mintTOKUBAI = Trim(strData)
 
                 Case 22  '税区分(⑯→⑬)
-                    .Item(intLine).mintTAXKUBN = Trim(strData)
+                    .mintTAXKUBN = Trim(strData)
                     '## 2019.03.27 MOD STA --------------------------------------------------------------------------------------------------
-                    If .Item(intLine).mintTAXKUBN = 0 Or .Item(intLine).mintTAXKUBN = 1 Or .Item(intLine).mintTAXKUBN = 2 Or .Item(intLine).mintTAXKUBN = 9 Then
+                    If .mintTAXKUBN = 0 Or .mintTAXKUBN = 1 Or .mintTAXKUBN = 2 Or .mintTAXKUBN = 9 Then
                         '## 2019.03.27 MOD  END --------------------------------------------------------------------------------------------------
                     Else
-                        .Item(intLine).mintERR = gintERRType
-                        .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        .mintERR = gintERRType
+                        .mstrErr = .mstrErr & "," & strKName & "(C)"
                     End If
 
                 Case 23  '個数
-                    .Item(intLine).mdecKOSU = Trim(strData)
+                    .mdecKOSU = Trim(strData)
 
                 Case 24  '売上計(10)
-                    .Item(intLine).mdecDKIN = Trim(strData)
+                    .mdecDKIN = Trim(strData)
 
                 Case 25  '売上消費税
-                    .Item(intLine).mdecDKINS = Trim(strData)
+                    .mdecDKINS = Trim(strData)
 
                 Case 26  '返品計(16)
-                    .Item(intLine).mdecUKIN = Trim(strData)
+                    .mdecUKIN = Trim(strData)
 
                 Case 27  '返品消費税
-                    .Item(intLine).mdecUKINS = Trim(strData)
+                    .mdecUKINS = Trim(strData)
 
                 Case 28  '売上対象計
-                    .Item(intLine).mdecURKIN = Trim(strData)
+                    .mdecURKIN = Trim(strData)
 
                 Case 29  '売上消費税対象
-                    .Item(intLine).mdecURKINS = Trim(strData)
+                    .mdecURKINS = Trim(strData)
 
                 Case 30  '売上計
-                    .Item(intLine).mdecDKEI = Trim(strData)
+                    .mdecDKEI = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
                         ' Quantity times unit amount must equal the total exactly, with no
@@ -289,311 +289,311 @@ Partial Public Class mFrmH0591MHA
                         ' 359.99 is flagged. The product uses the 個数 and unit amount already
                         ' stored on this row, so columns 23 and 24 must be set before column 30
                         ' arrives.
-                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecDKIN = .Item(intLine).mdecDKEI Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        If Not .mdecKOSU * .mdecDKIN = .mdecDKEI Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(C)"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 31  '売上消費税計
-                    .Item(intLine).mdecDKEIS = Trim(strData)
+                    .mdecDKEIS = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
                         ' Same exact-product rule: 個数 times 売上消費税 (column 25, already stored on
                         ' the row) must equal this total.
-                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecDKINS = .Item(intLine).mdecDKEIS Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        If Not .mdecKOSU * .mdecDKINS = .mdecDKEIS Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(C)"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 32  '返品計
-                    .Item(intLine).mdecUKEI = Trim(strData)
+                    .mdecUKEI = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
                         ' Same exact-product rule: 個数 times 返品計(16) (column 26) must equal this
                         ' total.
-                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecUKIN = .Item(intLine).mdecUKEI Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        If Not .mdecKOSU * .mdecUKIN = .mdecUKEI Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(C)"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 33  '返品消費税計
-                    .Item(intLine).mdecUKEIS = Trim(strData)
+                    .mdecUKEIS = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
                         ' Same exact-product rule: 個数 times 返品消費税 (column 27) must equal this
                         ' total.
-                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecUKINS = .Item(intLine).mdecUKEIS Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        If Not .mdecKOSU * .mdecUKINS = .mdecUKEIS Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(C)"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 34  '売上対象計(22)
-                    .Item(intLine).mdecURKEI = Trim(strData)
+                    .mdecURKEI = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
                         ' Same exact-product rule: 個数 times 売上対象計 (column 28) must equal this
                         ' total.
-                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecURKIN = .Item(intLine).mdecURKEI Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        If Not .mdecKOSU * .mdecURKIN = .mdecURKEI Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(C)"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 35  '売上消費税対象計
-                    .Item(intLine).mdecURKEIS = Trim(strData)
+                    .mdecURKEIS = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
                         ' Same exact-product rule: 個数 times 売上消費税対象 (column 29) must equal this
                         ' total.
-                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecURKINS = .Item(intLine).mdecURKEIS Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        If Not .mdecKOSU * .mdecURKINS = .mdecURKEIS Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(C)"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 36  'ネバ区分
-                    .Item(intLine).mintNKUBN = Trim(strData)
+                    .mintNKUBN = Trim(strData)
                     ' Only values above 9 are flagged, whatever intChk is.
-                    If .Item(intLine).mintNKUBN > 9 Then
-                        .Item(intLine).mintERR = gintERRType
-                        .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                    If .mintNKUBN > 9 Then
+                        .mintERR = gintERRType
+                        .mstrErr = .mstrErr & "," & strKName & "(C)"
                     End If
 
                 Case 37 'ネバ引
-                    .Item(intLine).mdecNEBK = Trim(strData)
+                    .mdecNEBK = Trim(strData)
                     ' A zero discount is always accepted. A nonzero one needs ネバ区分 (column 36,
                     ' stored earlier on this row) to be 1, 2, 3 or 6.
-                    If .Item(intLine).mdecNEBK = 0 Then
+                    If .mdecNEBK = 0 Then
                     Else
-                        Select Case .Item(intLine).mintNKUBN
+                        Select Case .mintNKUBN
                             Case 1, 2, 3, 6
                             Case Else
-                                .Item(intLine).mintERR = gintERRType
-                                .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                                .mintERR = gintERRType
+                                .mstrErr = .mstrErr & "," & strKName & "(C)"
                         End Select
                     End If
 
                 Case 38 'ネバ引消費税
-                    .Item(intLine).mdecNEBKS = Trim(strData)
+                    .mdecNEBKS = Trim(strData)
                     ' Same rule as ネバ引: zero always passes, and a nonzero value needs ネバ区分 1, 2, 3
                     ' or 6.
-                    If .Item(intLine).mdecNEBKS = 0 Then
+                    If .mdecNEBKS = 0 Then
 
                     Else
-                        Select Case .Item(intLine).mintNKUBN
+                        Select Case .mintNKUBN
                             Case 1, 2, 3, 6
                             Case Else
-                                .Item(intLine).mintERR = gintERRType
-                                .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                                .mintERR = gintERRType
+                                .mstrErr = .mstrErr & "," & strKName & "(C)"
                         End Select
                     End If
 
                 Case 39 '正引案分
-                    .Item(intLine).mdecSKEIANBN = Trim(strData)
+                    .mdecSKEIANBN = Trim(strData)
                     ' Any 正引案分 value, zero included, is flagged unless ネバ区分 is 6. Unlike ネバ引, a
                     ' zero here is not exempt.
-                    Select Case .Item(intLine).mintNKUBN
+                    Select Case .mintNKUBN
                         Case 6
 
                         Case Else
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(C)"
                     End Select
 
                 Case 40 '混売案分
-                    .Item(intLine).mdecMIXANBN = Trim(strData)
+                    .mdecMIXANBN = Trim(strData)
                     ' This is valid only when the row's 区分 (column 5) is 3. Any value in this
                     ' column, zero included, is flagged otherwise, and the check runs whatever
                     ' intChk is.
-                    Select Case .Item(intLine).mintKUBN
+                    Select Case .mintKUBN
                         Case 3
                         Case Else
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(C)"
                     End Select
 
                 Case 41 '消費税案分
-                    .Item(intLine).mdecTAXANBN = Trim(strData)
+                    .mdecTAXANBN = Trim(strData)
 
                 Case 42 '帯広店行数(13)
-                    .Item(intLine).mintKYKSO = Trim(strData)
+                    .mintKYKSO = Trim(strData)
 
                 Case 43 '帯広店行数(15)
-                    .Item(intLine).mintKYKSO1 = Trim(strData)
+                    .mintKYKSO1 = Trim(strData)
 
                 Case 44  '処理時間
-                    .Item(intLine).mintUTIME = Trim(strData)
+                    .mintUTIME = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
                         ' The value is compared as a single number read as HHMMSS, so 235959 is
                         ' the largest accepted value. Anything above it is flagged with the date
                         ' marker.
-                        If .Item(intLine).mintUTIME > 235959 Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(DATE)"
+                        If .mintUTIME > 235959 Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(DATE)"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 53  'ﾒｰｶｰ品番
-                    .Item(intLine).mstrHINBAN = Trim(strData)
+                    .mstrHINBAN = Trim(strData)
 
                 Case 54  '商品分類２
                     '--------------------------------------------------------------------------
-                    .Item(intLine).mintCOLONO = Trim(strData)
+                    .mintCOLONO = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
                         ' The first argument to FncSName_Check differs per classification column
                         ' (8, 6 and 3 here) and must stay paired with its column.
-                        If FncSName_Check(8, .Item(intLine).mintCOLONO) = False Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintCOLONO & ")"
+                        If FncSName_Check(8, .mintCOLONO) = False Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(" & .mintCOLONO & ")"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 55  '商品分類５
-                    .Item(intLine).mintSIZENO = Trim(strData)
+                    .mintSIZENO = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
-                        If FncSName_Check(6, .Item(intLine).mintSIZENO) = False Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintSIZENO & ")"
+                        If FncSName_Check(6, .mintSIZENO) = False Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(" & .mintSIZENO & ")"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 56  '商品分類１
-                    .Item(intLine).mintKISETU = Trim(strData)
+                    .mintKISETU = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
-                        If FncSName_Check(3, .Item(intLine).mintKISETU) = False Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(" & .Item(intLine).mintKISETU & ")"
+                        If FncSName_Check(3, .mintKISETU) = False Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(" & .mintKISETU & ")"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 57  '商品分類３
-                    .Item(intLine).mstrCOLOR = Trim(strData)
+                    .mstrCOLOR = Trim(strData)
 
                 Case 58  '商品分類４
-                    .Item(intLine).mstrSSIZE = Trim(strData)
+                    .mstrSSIZE = Trim(strData)
 
                 Case 60  '物産_上代
-                    .Item(intLine).mdecBUDUMI_P = Trim(strData)
+                    .mdecBUDUMI_P = Trim(strData)
 
                 Case 61  '物産_金額
-                    .Item(intLine).mdecBUDUMI_PKIN = Trim(strData)
+                    .mdecBUDUMI_PKIN = Trim(strData)
 
                 Case 62  '物産_計
-                    .Item(intLine).mdecBUDUMI_PKEI = Trim(strData)
+                    .mdecBUDUMI_PKEI = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
                         ' Same exact-product rule: 個数 times 物産_金額 (column 61) must equal this
                         ' total.
-                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecBUDUMI_PKIN = .Item(intLine).mdecBUDUMI_PKEI Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        If Not .mdecKOSU * .mdecBUDUMI_PKIN = .mdecBUDUMI_PKEI Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(C)"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 63  '物産_金額消費税
-                    .Item(intLine).mdecBUDUMI_KIN = Trim(strData)
+                    .mdecBUDUMI_KIN = Trim(strData)
 
                 Case 64  '物産_消費税計
-                    .Item(intLine).mdecBUDUMI_KEI = Trim(strData)
+                    .mdecBUDUMI_KEI = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
                         ' Same exact-product rule: 個数 times 物産_金額消費税 (column 63) must equal this
                         ' total.
-                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecBUDUMI_KIN = .Item(intLine).mdecBUDUMI_KEI Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        If Not .mdecKOSU * .mdecBUDUMI_KIN = .mdecBUDUMI_KEI Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(C)"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 65 'SDシール_上代
-                    .Item(intLine).mdecSDKIN = Trim(strData)
+                    .mdecSDKIN = Trim(strData)
 
                 Case 66 'SDシール_金額
-                    .Item(intLine).mdecSDKINS = Trim(strData)
+                    .mdecSDKINS = Trim(strData)
 
                 Case 67 'SDシール_計
-                    .Item(intLine).mdecSDKEI = Trim(strData)
+                    .mdecSDKEI = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
                         ' Same exact-product rule: 個数 times SDシール_上代 (column 65) must equal this
                         ' total.
-                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecSDKIN = .Item(intLine).mdecSDKEI Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        If Not .mdecKOSU * .mdecSDKIN = .mdecSDKEI Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(C)"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 68 'SDシール_金額消費税
-                    .Item(intLine).mdecSDKEIS = Trim(strData)
+                    .mdecSDKEIS = Trim(strData)
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                     If intChk = 1 Then
                         ' Same exact-product rule: 個数 times SDシール_金額 (column 66) must equal this
                         ' total.
-                        If Not .Item(intLine).mdecKOSU * .Item(intLine).mdecSDKINS = .Item(intLine).mdecSDKEIS Then
-                            .Item(intLine).mintERR = gintERRType
-                            .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strKName & "(C)"
+                        If Not .mdecKOSU * .mdecSDKINS = .mdecSDKEIS Then
+                            .mintERR = gintERRType
+                            .mstrErr = .mstrErr & "," & strKName & "(C)"
                         End If
                     End If
 
                     '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
                 Case 90 'エラーフラグ
                     ' The flag is set from gintERRType without reading the field text.
-                    .Item(intLine).mintERR = gintERRType
+                    .mintERR = gintERRType
 
                 Case 91 'エラー内容
                     ' The text is appended untrimmed, after the same comma separator the checks
                     ' use.
-                    .Item(intLine).mstrErr = .Item(intLine).mstrErr & "," & strData
+                    .mstrErr = .mstrErr & "," & strData
 
                 Case 92 '更新キー
                     ' Any value in this column marks the row with 9, and the text itself is not
                     ' stored.
-                    .Item(intLine).mintERR = 9
+                    .mintERR = 9
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
 
                 Case 101  '数量
                     ' Columns 101 to 110 are stored without any check, since intChk is always 0
                     ' for columns 90 and above.
-                    .Item(intLine).mdecKEI1 = Trim(strData)
+                    .mdecKEI1 = Trim(strData)
                 Case 102
-                    .Item(intLine).mdecKEI2 = Trim(strData)
+                    .mdecKEI2 = Trim(strData)
                 Case 103
-                    .Item(intLine).mdecKEI3 = Trim(strData)
+                    .mdecKEI3 = Trim(strData)
                 Case 104
-                    .Item(intLine).mdecKEI4 = Trim(strData)
+                    .mdecKEI4 = Trim(strData)
                 Case 105
-                    .Item(intLine).mdecKEI5 = Trim(strData)
+                    .mdecKEI5 = Trim(strData)
                 Case 106
-                    .Item(intLine).mdecKEI6 = Trim(strData)
+                    .mdecKEI6 = Trim(strData)
                 Case 107
-                    .Item(intLine).mdecKEI7 = Trim(strData)
+                    .mdecKEI7 = Trim(strData)
                 Case 108
-                    .Item(intLine).mdecKEI8 = Trim(strData)
+                    .mdecKEI8 = Trim(strData)
                 Case 109
-                    .Item(intLine).mdecKEI9 = Trim(strData)
+                    .mdecKEI9 = Trim(strData)
                 Case 110
-                    .Item(intLine).mdecKEI10 = Trim(strData)
+                    .mdecKEI10 = Trim(strData)
             End Select
             ' Always True, because nothing in this function changes bolReturn. A failed check is
             ' reported only through mintERR and mstrErr on the row, so callers must read those

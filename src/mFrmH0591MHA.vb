@@ -52,7 +52,6 @@ Partial Public Class mFrmH0591MHA
     '　戻値 :なし                                                                 
     '--------------------------------------------------------------------------------
     Private mintBumon As Integer
-    Private mintHasu As Integer
 
     Public mXml画面定義 As New XmlData
 
