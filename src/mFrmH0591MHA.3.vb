@@ -464,8 +464,8 @@ SkipWrite:
         Try
             Dim strItemData() As String = Split(strData, ",")   'CSV読込行を論理項目に分解
             '        
-            Dim intSAL_DATE As Integer = Val(strItemData(gudt項目Data(2).intColam - 1))  'SAL_DATEの取得
-            Dim intDEN_DATE As Integer = Val(strItemData(gudt項目Data(9).intColam - 1))  'DEN_DATEの取得
+            Dim intSAL_DATE As Integer = Val(strItemData(Math.Max(gudt項目Data(2).intColam - 1, 0)))  'SAL_DATEの取得
+            Dim intDEN_DATE As Integer = Val(strItemData(Math.Max(gudt項目Data(9).intColam - 1, 0)))  'DEN_DATEの取得
 
             '    ※SAL_DATEがロック日付より右にないか。かつSAL_DATEがロック開始日とロック終了日の間にないか。
             '    ※DEN_DATEがロック日付より右にないか。かつDEN_DATEがロック開始日とロック終了日の間にないか。

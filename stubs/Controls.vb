@@ -24,15 +24,16 @@ Namespace cntFkeyPanel
         Private mintPage As Integer = 1
 
         Public Sub New()
-            mlblMsg.SetBounds(0, 0, 1012, 24)
+            AutoScaleMode = AutoScaleMode.None
+            mlblMsg.SetBounds(0, 0, 1012, 13)
             mlblMsg.TextAlign = ContentAlignment.MiddleCenter
-            mpbrBar.SetBounds(0, 26, 1012, 14)
+            mpbrBar.SetBounds(0, 14, 1012, 10)
             Controls.Add(mlblMsg)
             Controls.Add(mpbrBar)
             For i As Integer = 1 To 12
                 Dim intKey As Integer = i
                 mbtnKey(i) = New Button With {.Name = "btnF" & i, .TabStop = False}
-                mbtnKey(i).SetBounds(4 + (i - 1) * 84, 44, 80, 52)
+                mbtnKey(i).SetBounds(4 + (i - 1) * 84, 26, 80, 30)
                 AddHandler mbtnKey(i).Click, Sub() cntFkey_Down_Chk(intKey)
                 AddHandler mbtnKey(i).MouseEnter, Sub() RaiseEvent cntFkey_Mouse(True, intKey)
                 AddHandler mbtnKey(i).MouseLeave, Sub() RaiseEvent cntFkey_Mouse(False, intKey)
@@ -60,7 +61,7 @@ Namespace cntFkeyPanel
                     For i As Integer = 1 To 12
                         Dim intSlot As Integer = i + (mintPage - 1) * 12
                         With mbtnKey(i)
-                            .Text = mcntFPstrL_NAME(intSlot) & vbCrLf & mcntFPstrB_NAME(intSlot)
+                            .Text = mcntFPstrL_NAME(intSlot) & " " & mcntFPstrB_NAME(intSlot)
                             .BackColor = mcntFPcolBColor(intSlot)
                             .ForeColor = mcntFPcolFColor(intSlot)
                             .Enabled = mcntFPintF_FUNC(intSlot)

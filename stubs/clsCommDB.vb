@@ -199,6 +199,7 @@ Namespace clsCommDB
                     End If
                 End Using
             Catch ex As Exception
+                psbログ出力ERR_LOG("CSV_READ", "ファイル選択失敗", ex)
                 mintCSV_Read_Status = 3
             End Try
             Return mintCSV_Read_Status = 0
@@ -230,6 +231,7 @@ Namespace clsCommDB
                     End If
                 End Using
             Catch ex As Exception
+                psbログ出力ERR_LOG("CSV_WRITE", "ファイル選択失敗", ex)
                 mintCSV_Write_Status = 9
             End Try
             Return mintCSV_Write_Status = 0

@@ -52,6 +52,20 @@ Public Class AppRunner
         End Using
     End Sub
 
+    '取込定義ファイルを既定に戻し、項目の文字列を差し替える（例："伝票番号,0001" → "伝票番号,0000"）
+    Public Shared Sub psb定義(ByVal ParamArray strReplace() As String)
+        Dim strDef As String = Path.Combine(gstrAppDir, "INI", "H0591MHA_売上CSV取込.xml")
+        File.Delete(strDef)
+        If strReplace.Length = 0 Then Exit Sub
+        pfcRun(Sub(frm) Return)
+        Dim enc As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
+        Dim strText As String = File.ReadAllText(strDef, enc)
+        For i As Integer = 0 To strReplace.Length - 1 Step 2
+            strText = strText.Replace(strReplace(i), strReplace(i + 1))
+        Next
+        File.WriteAllText(strDef, strText, enc)
+    End Sub
+
     '前の起動で閉じた共通クラス・一覧を作り直す（プロセスを起動し直すのと同じ状態に）
     Private Shared Sub psbGlobals初期化()
         For Each fi As FieldInfo In GetType(modH0591MHA).GetFields(BindingFlags.Public Or BindingFlags.Static)
