@@ -354,6 +354,7 @@ SkipWrite:
                     If strReadItem(1) <> "Excel売上" Then
                         blnCsvData = False
                         objREAD.Close()
+                        objWrt.Close() : File.Delete(strTempFile)
                         Exit Sub
                     End If
                 ElseIf intFILE_CNT > 2 Then

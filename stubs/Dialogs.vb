@@ -34,6 +34,7 @@ Namespace frmMASTER_GET
             lstMaster.Columns.Add("コード", 100)
             lstMaster.Columns.Add("名称", 220)
             Controls.Add(lstMaster)
+            Controls.Add(pfc閉じる(Me))
         End Sub
 
         '14:担当者マスタ
@@ -50,6 +51,14 @@ Namespace frmMASTER_GET
                 End Using
             End Using
         End Sub
+
+        '画面下の「閉じる」ボタン（Esc でも閉じる）
+        Public Shared Function pfc閉じる(ByVal frm As Form) As Button
+            Dim btn As New Button With {.Text = "閉じる", .Dock = DockStyle.Bottom, .Height = 32}
+            AddHandler btn.Click, Sub() frm.Close()
+            frm.CancelButton = btn
+            Return btn
+        End Function
 
         Private Sub lstMaster_ItemActivate(sender As Object, e As EventArgs) Handles lstMaster.ItemActivate
             mlngOutCD = CLng(lstMaster.SelectedItems(0).Text)
@@ -116,6 +125,7 @@ Namespace frm店舗選択
             ClientSize = New Size(300, 360)
             StartPosition = FormStartPosition.CenterParent
             Controls.Add(lstTenpo)
+            Controls.Add(frmMASTER_GET.mfrmMASTER_GET.pfc閉じる(Me))
         End Sub
 
         '会社の店舗一覧
@@ -123,7 +133,7 @@ Namespace frm店舗選択
             MyBase.OnLoad(e)
             lstTenpo.Items.Clear()
             Using cmd As New OracleCommand("SELECT CD, NAME FROM TENPO WHERE KAISYA = :k ORDER BY CD", mcnnMate)
-                cmd.Parameters.Add(":k", gobjcommDB.Xml初期設定.Xml会社)
+                cmd.Parameters.Add(":k", CInt(gobjcommDB.Xml初期設定.Xml会社))
                 Using rdr As OracleDataReader = cmd.ExecuteReader()
                     While rdr.Read()
                         lstTenpo.Items.Add(Format(rdr("CD"), "0000") & " " & CStr(rdr("NAME")))

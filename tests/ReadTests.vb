@@ -52,6 +52,7 @@ Public Class ReadTests
         Assert.Equal({strFile, "5", "2", "3"}, strCounts)
         Assert.Equal({True, True, False, False, False}, {blnKey(12), blnKey(5), blnKey(9), blnKey(10), blnKey(11)})
         Assert.Equal({0, 0, 9, 9, 9}, {gudtURTZ(1).mintERR, gudtURTZ(2).mintERR, gudtURTZ(3).mintERR, gudtURTZ(4).mintERR, gudtURTZ(5).mintERR})
+        Assert.False(File.Exists(Path.Combine(AppRunner.gstrWork, "URIAGE_temp.csv")))
         Assert.Contains("商品(4901234567890)", gudtURTZ(3).mstrErr)
         Assert.Contains("店舗(3)", gudtURTZ(4).mstrErr)
         Assert.Contains("数量(Nu)", gudtURTZ(5).mstrErr)
