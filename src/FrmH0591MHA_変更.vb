@@ -23,6 +23,7 @@ Public Class FrmH0591MHA_変更
         dgv定義.SetBounds(8, 8, 984, 576)
         dgv定義.AllowUserToAddRows = False
         dgv定義.AllowUserToDeleteRows = False
+        dgv定義.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
         dgv定義.Columns.Add("項目", "項目")
         For Each strCol As String In mstrCol
             dgv定義.Columns.Add(strCol, strCol)

@@ -275,7 +275,7 @@ Partial Public Class mFrmH0591MHA
                     Me.lblOKNG_Co.Text = Format(gintOKNG_Co, "#0")
                     Me.lblNG_CO.Text = Format(gintNG_Co, "#0")
                     Fkey(1) = True
-                    Fkey(3) = False
+                    Fkey(3) = True
                     ' The error keys F5 to F8 stay on only when warning plus failed rows is above
                     ' zero. For example, 10 valid, 2 warning and 0 failed turns them on, while 10,
                     ' 0 and 0 turns them off.
@@ -362,7 +362,7 @@ Partial Public Class mFrmH0591MHA
                 frmInput.mXml画面定義.Xml特売 = mXml画面定義.Xml特売
                 frmInput.mXml画面定義.Xml税区分 = mXml画面定義.Xml税区分
                 frmInput.mXml画面定義.Xml数量 = mXml画面定義.Xml数量
-                frmInput.mXml画面定義.Xml原価 = mXml画面定義.Xml素原価
+                frmInput.mXml画面定義.Xml原価 = mXml画面定義.Xml原価
                 frmInput.mXml画面定義.Xml原価S = mXml画面定義.Xml原価S
                 frmInput.mXml画面定義.Xml売価 = mXml画面定義.Xml売価
                 frmInput.mXml画面定義.Xml売価S = mXml画面定義.Xml売価S
