@@ -95,55 +95,30 @@ Namespace clsTANTO
             Return True
         End Function
 
-        Protected Overrides ReadOnly Property pstrIndexSQL As String
-            Get
-                Return "SELECT CD FROM TANTO WHERE KAISYA = :p0"
-            End Get
-        End Property
     End Class
 End Namespace
 
 Namespace clsTENPO
     Public Class mclsTENPO
         Inherits mclsMaster
-        Protected Overrides ReadOnly Property pstrIndexSQL As String
-            Get
-                Return "SELECT CD FROM TENPO WHERE KAISYA = :p0"
-            End Get
-        End Property
     End Class
 End Namespace
 
 Namespace clsMAKER
     Public Class mclsMAKER
         Inherits mclsMaster
-        Protected Overrides ReadOnly Property pstrIndexSQL As String
-            Get
-                Return "SELECT CD FROM MAKER WHERE KAISYA = :p0"
-            End Get
-        End Property
     End Class
 End Namespace
 
 Namespace clsCLASS
     Public Class mclsCLASS
         Inherits mclsMaster
-        Protected Overrides ReadOnly Property pstrIndexSQL As String
-            Get
-                Return "SELECT CD FROM CLASS WHERE KAISYA = :p0"
-            End Get
-        End Property
     End Class
 End Namespace
 
 Namespace clsSIIRE
     Public Class mclsSIIRE
         Inherits mclsMaster
-        Protected Overrides ReadOnly Property pstrIndexSQL As String
-            Get
-                Return "SELECT CD FROM SIIRE WHERE KAISYA = :p0"
-            End Get
-        End Property
     End Class
 End Namespace
 
@@ -205,11 +180,6 @@ Namespace clsBUMON
             Return True
         End Function
 
-        Protected Overrides ReadOnly Property pstrIndexSQL As String
-            Get
-                Return "SELECT CD FROM BUMON WHERE KAISYA = :p0"
-            End Get
-        End Property
     End Class
 End Namespace
 

@@ -298,10 +298,10 @@ Namespace clsCommDB
 
         Public mintKAISYA As Integer
 
-        '一覧の SQL（:p0 は会社）
+        '一覧の SQL（:p0 は会社。既定はクラス名 mclsXXX の表 XXX のコード）
         Protected Overridable ReadOnly Property pstrIndexSQL As String
             Get
-                Return ""
+                Return "SELECT CD FROM " & Me.GetType().Name.Substring(4) & " WHERE KAISYA = :p0"
             End Get
         End Property
     End Class

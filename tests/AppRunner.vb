@@ -21,6 +21,14 @@ Public Class AppRunner
         mblnDB = True
     End Sub
 
+    '各試験の前：DB の設定と売上を既定に、初期設定と取込定義を既定に
+    Public Shared Sub psb準備()
+        psbDB初期化()
+        pfcSQL("UPDATE SYSTM SET URILOCK = 20261130, URDENGYO = 10, HASU = 0; TRUNCATE URTZM, URTZT, URPRM, URPRT")
+        psb初期設定()
+        psb定義()
+    End Sub
+
     Public Shared Function pfcSQL(ByVal strSQL As String) As Object
         Using cnn As New Npgsql.NpgsqlConnection(pstrConnect)
             cnn.Open()

@@ -7,10 +7,7 @@ Public Class DefinitionTests
     Private ReadOnly menc As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
 
     Public Sub New()
-        AppRunner.psbDB初期化()
-        AppRunner.pfcSQL("UPDATE SYSTM SET URILOCK = 20261130, URDENGYO = 10")
-        AppRunner.psb初期設定()
-        AppRunner.psb定義()
+        AppRunner.psb準備()
     End Sub
 
     '定義画面の行（項目名 → 行）

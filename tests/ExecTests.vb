@@ -8,9 +8,7 @@ Public Class ExecTests
     Private ReadOnly mstrREAD As String = Path.Combine(AppRunner.gstrWork, "READ")
 
     Public Sub New()
-        AppRunner.psbDB初期化()
-        AppRunner.pfcSQL("UPDATE SYSTM SET URILOCK = 20261130, URDENGYO = 10; TRUNCATE URTZM, URTZT, URPRM, URPRT")
-        AppRunner.psb初期設定()
+        AppRunner.psb準備()
         For Each strDir As String In {mstrOK, mstrNG, mstrREAD}
             If Directory.Exists(strDir) Then Directory.Delete(strDir, True)
             Directory.CreateDirectory(strDir)

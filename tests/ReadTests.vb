@@ -8,10 +8,7 @@ Public Class ReadTests
     Public Const mstrOK2 As String = "1,20261215,101500,5001,2,1,1,4901234567894,,10,1,110,77,110,1,0"
 
     Public Sub New()
-        AppRunner.psbDB初期化()
-        AppRunner.pfcSQL("UPDATE SYSTM SET URILOCK = 20261130, URDENGYO = 10; TRUNCATE URTZM, URTZT, URPRM, URPRT")
-        AppRunner.psb初期設定()
-        AppRunner.psb定義()
+        AppRunner.psb準備()
     End Sub
 
     'CSV を書き、F11 で選んで F10 で読む

@@ -8,10 +8,7 @@ Public Class ReportTests
         "3,20261215,102000,5003,1,1,1,4901234567894,,10,1,110,77,110,1,0"}
 
     Public Sub New()
-        AppRunner.psbDB初期化()
-        AppRunner.pfcSQL("UPDATE SYSTM SET URILOCK = 20261130, URDENGYO = 10")
-        AppRunner.psb初期設定()
-        AppRunner.psb定義()
+        AppRunner.psb準備()
     End Sub
 
     Private Shared Function pfcPdfText(ByVal strFile As String) As String

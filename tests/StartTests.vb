@@ -5,9 +5,7 @@ Imports H0591MHA
 Public Class StartTests
 
     Public Sub New()
-        AppRunner.psbDB初期化()
-        AppRunner.pfcSQL("UPDATE SYSTM SET URILOCK = 20261130, URDENGYO = 10")
-        AppRunner.psb初期設定()
+        AppRunner.psb準備()
     End Sub
 
     <Fact>
