@@ -8,16 +8,7 @@ Imports Npgsql
 Namespace Oracle.DataAccess.Client
 
     Public Class OracleConnection
-        Implements IDisposable
-
         Friend mobjConn As New NpgsqlConnection()
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal strConnect As String)
-            mobjConn.ConnectionString = strConnect
-        End Sub
 
         Public Property ConnectionString As String
             Get
@@ -45,10 +36,6 @@ Namespace Oracle.DataAccess.Client
         Public Function BeginTransaction() As OracleTransaction
             Return New OracleTransaction(mobjConn.BeginTransaction())
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            mobjConn.Dispose()
-        End Sub
     End Class
 
     Public Class OracleTransaction
@@ -142,10 +129,6 @@ Namespace Oracle.DataAccess.Client
                 Return mobjRdr(strName)
             End Get
         End Property
-
-        Public Sub Close()
-            mobjRdr.Close()
-        End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
             mobjRdr.Dispose()
