@@ -175,8 +175,9 @@ Namespace GrapeCity.ActiveReports.Viewer.Win
             e.Graphics.TranslateTransform(AutoScrollPosition.X + 10, AutoScrollPosition.Y + 10)
             For Each objPage As Page In mobjDoc.Pages
                 e.Graphics.FillRectangle(Brushes.White, 0, 0, Page.Width, Page.Height)
+                '位置も字の大きさも pt を１単位として描く。字幅は PDF（半角 0.5em）と同じ等幅ゴシック
                 For Each objItem As PageItem In objPage.Items
-                    Using fnt As New Font(Font.FontFamily, objItem.Size, GraphicsUnit.Point)
+                    Using fnt As New Font("IPAGothic", objItem.Size, GraphicsUnit.Pixel)
                         e.Graphics.DrawString(objItem.Text, fnt, Brushes.Black, objItem.Left, objItem.Top - objItem.Size)
                     End Using
                 Next
