@@ -275,11 +275,14 @@ SkipWrite:
             If Fnc入力禁止日チェック処理() = False Then
                 'NGメッセージ表示      
                 Dim msgDate As String = gintLockDate
-                ' gintLockDate must have at least 8 digits in yyyyMMdd form. It is the last locked
-                ' day, so the message starts from the day after it.
-                Dim msgDate0 As String = msgDate.Substring(0, 4) & "/" & msgDate.Substring(4, 2) & "/" & msgDate.Substring(6, 2)
-                Dim ddd As Date = CDate(msgDate0)
-                Dim dateAddMsg As String = ddd.AddDays(1)
+                ' gintLockDate is the last locked day in yyyyMMdd form, so the message starts from
+                ' the day after it. With no lock set (0) the message shows no start day.
+                Dim dateAddMsg As String = ""
+                If msgDate.Length >= 8 Then
+                    Dim msgDate0 As String = msgDate.Substring(0, 4) & "/" & msgDate.Substring(4, 2) & "/" & msgDate.Substring(6, 2)
+                    Dim ddd As Date = CDate(msgDate0)
+                    dateAddMsg = ddd.AddDays(1)
+                End If
                 ' The "0000/00/00" format inserts slashes into the yyyyMMdd integer for display.
                 Dim msg As String = "売上ロック日 " & dateAddMsg & " ～ " & Format(gintLockDateEnd, "0000/00/00") & " 以外のデータが含まれています。取り込みできません。"
                 MessageBox.Show(msg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

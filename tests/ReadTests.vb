@@ -113,11 +113,13 @@ Public Class ReadTests
         Assert.Equal({0, 999, 999}, {gudtURTZ(1).mintLine, gudtURTZ(2).mintLine, gudtURTZ(3).mintLine})
     End Sub
 
-    '読込の拒否：ロック日以前の日付、ファイルなし
+    '読込の拒否：ロック日以前の日付、ロックなし（0）で日付の読めない空行、ファイルなし
     <Theory>
-    <InlineData("1,20261130,101500,5001,1,1,1,4901234567894,,10,1,110,77,110,1,0", "売上ロック日 ")>
-    <InlineData(Nothing, "処理対象はありませんでした。")>
-    Public Sub 読込が拒否されると画面が初期化される(strLine As String, strLog As String)
+    <InlineData(20261130, "1,20261130,101500,5001,1,1,1,4901234567894,,10,1,110,77,110,1,0", "売上ロック日 ")>
+    <InlineData(0, "", "売上ロック日  ～ ")>
+    <InlineData(20261130, Nothing, "処理対象はありませんでした。")>
+    Public Sub 読込が拒否されると画面が初期化される(intLock As Integer, strLine As String, strLog As String)
+        AppRunner.pfcSQL($"UPDATE SYSTM SET URILOCK = {intLock}")
         Dim strLogDir As String = Path.Combine(AppRunner.gstrWork, "LOG")
         If Directory.Exists(strLogDir) Then Directory.Delete(strLogDir, True)
         Dim strCount As String = Nothing

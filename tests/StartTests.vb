@@ -26,8 +26,10 @@ Public Class StartTests
     <Theory>
     <InlineData(20230131, 0, 20230228, 98)>
     <InlineData(20230115, 10, 20230131, 8)>
+    <InlineData(0, 10, 0, 8)>
     Public Sub ロック日の月末と伝票行数(intLock As Integer, intGyo As Integer, intLockEnd As Integer, intURDENGYO As Integer)
         AppRunner.pfcSQL($"UPDATE SYSTM SET URILOCK = {intLock}, URDENGYO = {intGyo}")
+        gintLockDateEnd = 0
         AppRunner.pfcRun(Sub(frm) Return)
         Assert.Equal(intLockEnd, gintLockDateEnd)
         Assert.Equal(intURDENGYO, gintURDENGYO)
