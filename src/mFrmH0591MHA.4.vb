@@ -66,7 +66,11 @@ Partial Public Class mFrmH0591MHA
 
                         ''連続No SET（行）
                         Call SubUrtz_Gyo_Set(intI, intEND)
-                        If FncDENP_Check(intI) = False Then                     ''連続No SET（伝票）
+                        ' A header row with the same slip key as the detail row before it closes
+                        ' that slip, whose first line already stored and checked the key.
+                        If (gudtURTZ(intI).mintSDATE = gintBack_SDATE And gudtURTZ(intI).mintTENPO = gintBack_TENPO And _
+                            gudtURTZ(intI).mintREGNO = gintBack_REGNO And gudtURTZ(intI).mintKUBN = gintBack_KUBN And _
+                            gudtURTZ(intI).mintDENP = gintBack_DENP) OrElse FncDENP_Check(intI) = False Then ''連続No SET（伝票）
                             If FncGYO_Check(intI) = False Then
                                 ''OK
                                 'WRITE
@@ -88,6 +92,7 @@ Partial Public Class mFrmH0591MHA
                         gintBack_REGNO = 0 And _
                         gintBack_KUBN = 0 And _
                         gintBack_DENP = 0 Then                                  ''初回明細行
+                        blnDenpErr = False                                      ''初期測
                         intEND = 1
                         ''連続No SET（伝票）
                         Call SubUrtz_Denp_Set(intI)

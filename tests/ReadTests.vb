@@ -100,6 +100,16 @@ Public Class ReadTests
         Assert.Contains("(外部伝票重複エラー)", gudtURTZ(4).mstrErr)
     End Sub
 
+    'ヘッダー行（行 999）は伝票を締める：直前の明細と同じ伝票なら重複でなく、登録済みの伝票なら重複、次の伝票は正常
+    <Fact>
+    Public Sub ヘッダー行は伝票を締め次の伝票に重複を持ち越さない()
+        AppRunner.pfcSQL("INSERT INTO URTZM (KAISYA, SDATE, TENPO, REGNO, KYAKU, DENP, GYO, TANTO) VALUES (1, 20261215, 1, 1, 0, 7001, 1, 1)")
+        AppRunner.pfcRun(Sub(frm) pfcRead(frm, mstrOK1, mstrOK1.Replace(",5001,1,", ",5001,999,"), mstrOK1.Replace(",5001,1,", ",7001,999,"),
+                                           mstrOK1.Replace(",5001,", ",5002,"), mstrOK2.Replace(",5001,", ",5002,")))
+        Assert.Equal({0, 0, 9, 0, 0}, {gudtURTZ(1).mintERR, gudtURTZ(2).mintERR, gudtURTZ(3).mintERR, gudtURTZ(4).mintERR, gudtURTZ(5).mintERR})
+        Assert.Contains("(外部伝票重複エラー)", gudtURTZ(3).mstrErr)
+    End Sub
+
     '採番：伝票行数（URDENGYO 4 → 2 行）を超えると新しい伝票
     <Fact>
     Public Sub 伝票行数を超える行は新しい伝票番号になる()
