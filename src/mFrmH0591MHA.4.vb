@@ -720,7 +720,7 @@ Partial Public Class mFrmH0591MHA
 
         mblnFlg = True
 
-        If intNumeric = 1 Then
+        If intNumeric <> 0 Then
             If IsNumeric(strData) Then
                 '数値ですOK
 

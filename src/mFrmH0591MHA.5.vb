@@ -88,8 +88,9 @@ Partial Public Class mFrmH0591MHA
 
                 Case 5  '区分
                     .mintKUBN = Trim(strData)
-                    ' The value must be 1 or 2. This check runs whatever intChk is.
-                    If .mintKUBN = 1 Or .mintKUBN = 2 Then
+                    ' The value must be 1, 2 or 3 (mixed sale, see column 40). This check runs
+                    ' whatever intChk is.
+                    If .mintKUBN = 1 Or .mintKUBN = 2 Or .mintKUBN = 3 Then
                     Else
                         .mintERR = 9
                         .mstrErr = .mstrErr & "," & strKName & "(C)"
@@ -101,7 +102,7 @@ Partial Public Class mFrmH0591MHA
                     If intChk = 1 Then
                         If FncKMF_Check(.mlngKYAKU) = False Then
                             .mintERR = gintERRType
-                            .mstrErr = .mstrErr & "," & strKName & "(" & .mintTENPO & ")"
+                            .mstrErr = .mstrErr & "," & strKName & "(" & .mlngKYAKU & ")"
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------
@@ -112,7 +113,7 @@ Partial Public Class mFrmH0591MHA
                     If intChk = 1 Then
                         If FncCCD_Check(.mlngCCD) = False Then
                             .mintERR = gintERRType
-                            .mstrErr = .mstrErr & "," & strKName & "(" & .mintTENPO & ")"
+                            .mstrErr = .mstrErr & "," & strKName & "(" & .mlngCCD & ")"
                         End If
                     End If
 

@@ -110,6 +110,17 @@ Public Class ReadTests
         Assert.Contains("(外部伝票重複エラー)", gudtURTZ(3).mstrErr)
     End Sub
 
+    '定義を変えた列の検査：数値種別 2 の数量に文字、区分 3（混売）とミックス按分
+    <Theory>
+    <InlineData("数量,0001,011,00000,001", "数量,0001,011,00000,002", "1,20261215,101500,5001,1,1,1,4901234567894,,10,x,110,77,110,1,0", 9, ",数量(N)")>
+    <InlineData("ミックス按分,0000,000", "ミックス按分,0001,009", "1,20261215,101500,5001,1,1,3,4901234567894,5,10,1,110,77,110,1,0", 0, "")>
+    Public Sub 定義を変えた列の検査(strFrom As String, strTo As String, strLine As String, intERR As Integer, strErr As String)
+        AppRunner.psb定義(strFrom, strTo)
+        AppRunner.pfcRun(Sub(frm) pfcRead(frm, strLine))
+        Assert.Equal(intERR, gudtURTZ(1).mintERR)
+        Assert.StartsWith(strErr, gudtURTZ(1).mstrErr & "")
+    End Sub
+
     '採番：伝票行数（URDENGYO 4 → 2 行）を超えると新しい伝票
     <Fact>
     Public Sub 伝票行数を超える行は新しい伝票番号になる()
