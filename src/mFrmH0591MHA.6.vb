@@ -166,7 +166,7 @@ Partial Public Class mFrmH0591MHA
 
                         ElseIf intUKEIS_Flag = 1 Then
                             decUKEIS_Tax = gudtURTZ(intline).mdecUKEIS / gudtURTZ(intline).mdecKOSU
-                            decUKEI_Zei = FncTAX_Comp(decUKEIS_Tax, False, .mintBUMON, gudtURTZ(intline).mintTAXKUBN, gudtURTZ(intline).mintSDATE)
+                            decUKEI_Zei = FncTAX_Comp(decUKEIS_Tax, False, gudtURTZ(intline).mintBUMON, gudtURTZ(intline).mintTAXKUBN, gudtURTZ(intline).mintSDATE)
                             sngSDKIN = decUKEI_Zei * decGenka_Rate / 100
 
                         ElseIf intURKEI_Flag = 1 Then
@@ -210,7 +210,7 @@ Partial Public Class mFrmH0591MHA
                     intSDKINS_Flag = 1
                 ElseIf intSDKIN_Flag = 1 Then
 
-                    sngSDKINS = FncTAX_Comp(sngSDKIN, True, .mintBUMON, gudtURTZ(intline).mintTAXKUBN, gudtURTZ(intline).mintSDATE)
+                    sngSDKINS = FncTAX_Comp(sngSDKIN, True, gudtURTZ(intline).mintBUMON, gudtURTZ(intline).mintTAXKUBN, gudtURTZ(intline).mintSDATE)
 
                     intSDKINS_Flag = 1
 

@@ -121,6 +121,15 @@ Public Class ReadTests
         Assert.StartsWith(strErr, gudtURTZ(1).mstrErr & "")
     End Sub
 
+    '部門売り（JAN 0）：素原価は売価合計税込から部門の原価率で出し、税は行の部門と税区分（2：税なし）で扱う
+    <Fact>
+    Public Sub 部門売りの原価は行の部門と税区分で出す()
+        AppRunner.psb定義("売上売価税込,0001", "売上売価税込,0000", "売価合計税込,0000,000,00001", "売価合計税込,0001,012,00000",
+                          "売上売価合計税込,0001,014,00001", "売上売価合計税込,0001,014,00000", "税区分,0000,000", "税区分,0001,009")
+        AppRunner.pfcRun(Sub(frm) pfcRead(frm, "1,20261215,101500,5001,1,1,1,0,2,10,2,220,,220,1,0"))
+        Assert.Equal({77D, 77D}, {gudtURTZ(1).mdecSDKIN, gudtURTZ(1).mdecSDKINS})
+    End Sub
+
     '採番：伝票行数（URDENGYO 4 → 2 行）を超えると新しい伝票
     <Fact>
     Public Sub 伝票行数を超える行は新しい伝票番号になる()
