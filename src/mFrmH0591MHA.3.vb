@@ -300,6 +300,7 @@ SkipWrite:
             '文字読込み
             blnRead = FncCSV読込処理_GO()
             lblOK_Co.Text = Format(gintOK_Co, "#0")
+            FncCSV読込処理 = blnRead
             lblOKNG_Co.Text = Format(gintOKNG_Co, "#0")
             lblNG_CO.Text = Format(gintNG_Co, "#0")
             gobjCommDB.psbログ出力("読込処理正常件数 ," & Format(gintOK_Co, "#0") & "件")
@@ -335,7 +336,6 @@ SkipWrite:
         Dim intFILE_CNT As Integer '読込行数
         ' Encoding.Default is used for both reading and writing, so the rewritten file keeps the
         ' system code page of the original.
-        Dim objREAD As New System.IO.StreamReader(gstrReadFile, System.Text.Encoding.Default)
         Dim strTempFile As String = Path.Combine(Path.GetDirectoryName(gstrReadFile), _
                                                   Path.GetFileNameWithoutExtension(gstrReadFile) & "_temp.csv")
         intFILE_CNT = 0
@@ -344,7 +344,7 @@ SkipWrite:
         Dim lngLastCod As Long = 0
         Dim blnPrice As Boolean = False 'キー商品があるとTrue
 
-        Using objWrt As StreamWriter = New StreamWriter(strTempFile, False, System.Text.Encoding.Default)
+        Using objREAD As New System.IO.StreamReader(gstrReadFile, System.Text.Encoding.Default), objWrt As StreamWriter = New StreamWriter(strTempFile, False, System.Text.Encoding.Default)
             Do Until objREAD.Peek = -1
                 strReadLine = objREAD.ReadLine
                 Dim strReadItem() As String = Split(strReadLine, ",")   'CSV読込行を論理項目に分解
@@ -354,7 +354,7 @@ SkipWrite:
                 If intFILE_CNT = 1 Then
                     ' Only a file whose first line has "Excel売上" in its second field is rewritten.
                     ' Any other file is left as it is, and the later steps read it unchanged.
-                    If strReadItem(1) <> "Excel売上" Then
+                    If strReadItem.Length < 2 OrElse strReadItem(1) <> "Excel売上" Then
                         blnCsvData = False
                         objREAD.Close()
                         objWrt.Close() : File.Delete(strTempFile)

@@ -130,6 +130,18 @@ Public Class ReadTests
         Assert.Equal({77D, 77D}, {gudtURTZ(1).mdecSDKIN, gudtURTZ(1).mdecSDKINS})
     End Sub
 
+    '１行目が１列だけ（表題の行）のファイルも読める
+    <Fact>
+    Public Sub 一列だけの一行目があるファイルも読める()
+        Dim strCount As String = Nothing
+        AppRunner.pfcRun(Sub(frm)
+                             File.WriteAllLines(pfc選択(frm), {"売上データ", mstrOK1})
+                             AppRunner.psbKey(frm, 10)
+                             strCount = pfcLabel(frm, "lblOK_Co")
+                         End Sub)
+        Assert.Equal("1", strCount)
+    End Sub
+
     '採番：伝票行数（URDENGYO 4 → 2 行）を超えると新しい伝票
     <Fact>
     Public Sub 伝票行数を超える行は新しい伝票番号になる()
