@@ -137,6 +137,7 @@ Partial Public Class mFrmH0591MHA
             strTitle = strTitle & .mstrHeaderNm6 & ","
             strTitle = strTitle & .mstrHeaderNm7 & ","
             strTitle = strTitle & .mstrHeaderNm8 & ","
+            strTitle = strTitle & .mstrHeaderNm9 & ","
         End With
         '
         If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strTitle) = True Then
@@ -299,8 +300,8 @@ SkipWrite:
 
             '文字読込み
             blnRead = FncCSV読込処理_GO()
-            lblOK_Co.Text = Format(gintOK_Co, "#0")
             FncCSV読込処理 = blnRead
+            lblOK_Co.Text = Format(gintOK_Co, "#0")
             lblOKNG_Co.Text = Format(gintOKNG_Co, "#0")
             lblNG_CO.Text = Format(gintNG_Co, "#0")
             gobjCommDB.psbログ出力("読込処理正常件数 ," & Format(gintOK_Co, "#0") & "件")

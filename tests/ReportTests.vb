@@ -86,7 +86,7 @@ Public Class ReportTests
         Dim strLine() As String = File.ReadAllLines(strCsv)
         Assert.Equal(4, strLine.Length)
         Assert.Equal("売上ＣＳＶ取込処理(H0591MHA)", strLine(0))
-        Assert.StartsWith("ライン,処理日,店舗,", strLine(1))
+        Assert.StartsWith("ライン,処理日,店舗,レジ番号,伝票番号,行,商品,エラータイプ,エラー内容 ", strLine(1))
         Assert.Equal("2,20261215,1,1,5002,1,4901234567890,処理エラー,,商品(4901234567890),", strLine(2))
         Assert.StartsWith("3,20261215,3,1,5003,1,4901234567894,未処理エラー,", strLine(3))
     End Sub
