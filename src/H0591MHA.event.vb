@@ -15,7 +15,7 @@ Partial Public Class mFrmH0591MHA
     '**************************************************
 
 
-    Private Sub FrmH0591MTA_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub mFrmH0591MHA_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
         Dim intI As Integer
         '   オプション項目
@@ -140,7 +140,7 @@ Partial Public Class mFrmH0591MHA
     End Sub
 
 
-    Private Sub FrmH0591MTA_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub mFrmH0591MHA_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.ShiftKey Then
             CntFP.cntsubFP_Disp(2)
 
@@ -160,7 +160,7 @@ Partial Public Class mFrmH0591MHA
 
     End Sub
 
-    Private Sub FrmH0591MTA_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
+    Private Sub mFrmH0591MHA_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
 
         If e.KeyCode = Keys.ShiftKey Then
             CntFP.cntsubFP_Disp(1)
@@ -578,7 +578,7 @@ Partial Public Class mFrmH0591MHA
         mblnERR_On = False
 
     End Sub
-    Private Sub mFrmH0591MTA_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub mFrmH0591MHA_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         '   Xmlの保存
 
         gobjCommDB.Xml初期設定.Xml担当者 = Format(glngIni担当者, "00000")

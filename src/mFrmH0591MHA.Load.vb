@@ -10,7 +10,7 @@ Partial Public Class mFrmH0591MHA
     ''' caller's connection, shares that connection, and reads settings and system tables into
     ''' globals.
     ''' </summary>
-    Private Sub mFrmH0591MTA_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub mFrmH0591MHA_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         gstrVER = "Ver " & ProductVersion
         gstrAPL_PATH = Application.StartupPath
         gobjCommDB.mstrPATH = gstrAPL_PATH
