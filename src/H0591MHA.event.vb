@@ -230,9 +230,9 @@ Partial Public Class mFrmH0591MHA
                     End If
                 End With
                 CntFP.cntsubFP_Disp(5)
-                intRtn = subPDFFile_Out()
+                intRtn = FncPDFFile_Out()
 
-                ' The PDF preview opens only when subPDFFile_Out returns 0.
+                ' The PDF preview opens only when FncPDFFile_Out returns 0.
                 If intRtn = 0 Then
                     gintPrintType = 3
                     frmPrint.ShowDialog()

@@ -11,7 +11,7 @@ Partial Public Class mFrmH0591MHA
     ''' <param name="strData">CSVデータ</param>
     ''' <returns>正常：true、異常：false</returns>
     ''' <remarks></remarks>
-    Private Function FncFncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
+    Private Function FncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
         '## 2013.01.15 ADD STA --------------------------------------------------------------------------------------------------
         Dim bolReturn As Boolean = True
         Dim strKName As String = ""

@@ -611,7 +611,7 @@ Partial Public Class mFrmH0591MHA
 
     End Sub
 
-    Private Function subPDFFile_Out() As Integer
+    Private Function FncPDFFile_Out() As Integer
 
         ' Both full-width and half-width spaces are removed from the title before it is used in
         ' the dialog title and the file name.
@@ -623,11 +623,11 @@ Partial Public Class mFrmH0591MHA
         gobjCommDB.pfcCSV_Write_Main()
 
         Dim strFileName As String = gobjCommDB.mstrCSV_Write_File_Name
-        subPDFFile_Out = gobjCommDB.mintCSV_Write_Status
+        FncPDFFile_Out = gobjCommDB.mintCSV_Write_Status
 
         ' The write status picks the message number. If the lookup fails, the previously set
         ' message text is displayed again.
-        Select Case subPDFFile_Out
+        Select Case FncPDFFile_Out
             Case 0
                 If gobjCommDB.FncGET_MSG(29, 29) = True Then
                     CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1

@@ -559,8 +559,8 @@ Partial Public Class mFrmH0591MHA
         ' A short row is rejected whole, with item 92 set to "9". For example, 30 fields gives
         ' "全体長(30)". Fields beyond gintMax_URTZMcolam are ignored.
         If strArray.Length < gintMax_URTZMcolam Then
-            FncFncCSV_Data_Set(intLine, 92, "9")
-            FncFncCSV_Data_Set(intLine, 91, "全体長(" & strArray.Length & ")")
+            FncCSV_Data_Set(intLine, 92, "9")
+            FncCSV_Data_Set(intLine, 91, "全体長(" & strArray.Length & ")")
             mblnFlg = False
         Else
             With gudtURTZ(intLine)
@@ -675,8 +675,8 @@ Partial Public Class mFrmH0591MHA
                 End If
             Else
                 'NULLエラー
-                FncFncCSV_Data_Set(intLine, 90, "1")
-                FncFncCSV_Data_Set(intLine, 91, STRITEM_NAME & "(Nu)")
+                FncCSV_Data_Set(intLine, 90, "1")
+                FncCSV_Data_Set(intLine, 91, STRITEM_NAME & "(Nu)")
             End If
         Else
             '数字だけCHKでOK
@@ -691,25 +691,25 @@ Partial Public Class mFrmH0591MHA
                         '数量チェックのみ
                         If FncByte_check2(strData, intByte, intNumeric) = True Then
                             ''点数は１０００点未満
-                            FncFncCSV_Data_Set(intLine, intXml, strData)
+                            FncCSV_Data_Set(intLine, intXml, strData)
                         Else
-                            FncFncCSV_Data_Set(intLine, 90, "1")
-                            FncFncCSV_Data_Set(intLine, 91, STRITEM_NAME & "(B2)")
+                            FncCSV_Data_Set(intLine, 90, "1")
+                            FncCSV_Data_Set(intLine, 91, STRITEM_NAME & "(B2)")
                         End If
                     Else
                         '桁数エラー
-                        FncFncCSV_Data_Set(intLine, 90, "1")
-                        FncFncCSV_Data_Set(intLine, 91, STRITEM_NAME & "(B)")
+                        FncCSV_Data_Set(intLine, 90, "1")
+                        FncCSV_Data_Set(intLine, 91, STRITEM_NAME & "(B)")
                     End If
                 Else
                     ' ZEROはダメ
-                    FncFncCSV_Data_Set(intLine, 90, "1")
-                    FncFncCSV_Data_Set(intLine, 91, STRITEM_NAME & "(Z)")
+                    FncCSV_Data_Set(intLine, 90, "1")
+                    FncCSV_Data_Set(intLine, 91, STRITEM_NAME & "(Z)")
                 End If
             Else
                 '数値ですエラー
-                FncFncCSV_Data_Set(intLine, 90, "1")
-                FncFncCSV_Data_Set(intLine, 91, STRITEM_NAME & "(N)")
+                FncCSV_Data_Set(intLine, 90, "1")
+                FncCSV_Data_Set(intLine, 91, STRITEM_NAME & "(N)")
             End If
         End If
         Return mblnFlg
