@@ -281,8 +281,8 @@ SkipWrite:
                 Dim dateAddMsg As String = ""
                 If msgDate.Length >= 8 Then
                     Dim msgDate0 As String = msgDate.Substring(0, 4) & "/" & msgDate.Substring(4, 2) & "/" & msgDate.Substring(6, 2)
-                    Dim ddd As Date = CDate(msgDate0)
-                    dateAddMsg = ddd.AddDays(1)
+                    Dim dtLockDate As Date = CDate(msgDate0)
+                    dateAddMsg = dtLockDate.AddDays(1)
                 End If
                 ' The "0000/00/00" format inserts slashes into the yyyyMMdd integer for display.
                 Dim msg As String = "売上ロック日 " & dateAddMsg & " ～ " & Format(gintLockDateEnd, "0000/00/00") & " 以外のデータが含まれています。取り込みできません。"

@@ -142,25 +142,25 @@ Partial Public Class mFrmH0591MHA
 
             ' The lock date is taken as yyyyMMdd digits. 0 or fewer than eight characters means
             ' no lock is set: gintLockDate becomes 0 and no month end is worked out.
-            Dim СтрЯчейки As [String] = gintLockDate
-            If СтрЯчейки.Length < 8 Then
+            Dim strLockDate As String = gintLockDate
+            If strLockDate.Length < 8 Then
                 gintLockDate = 0
             Else
-                Dim d1 As DateTime
-                d1 = DateTime.Parse(СтрЯчейки.Substring(0, 4) + "/" + СтрЯчейки.Substring(4, 2) + "/" + СтрЯчейки.Substring(6, 2))
+                Dim dtLockDate As DateTime
+                dtLockDate = DateTime.Parse(strLockDate.Substring(0, 4) + "/" + strLockDate.Substring(4, 2) + "/" + strLockDate.Substring(6, 2))
 
 
-                Dim date1 As Date
+                Dim dtNextDate As Date
                 Dim dtFirstDate As DateTime
                 ' One day is added before taking the month, so a lock on a month's last day moves to
                 ' the next month's end. Lock 20230131 gives 20230228, and lock 20230115 gives
                 ' 20230131.
-                date1 = d1.AddDays(1)
-                dtFirstDate = New Date(date1.Year, date1.Month, 1)     '初日取得
+                dtNextDate = dtLockDate.AddDays(1)
+                dtFirstDate = New Date(dtNextDate.Year, dtNextDate.Month, 1)     '初日取得
 
-                Dim dataetest As Date
-                dataetest = dtFirstDate.AddMonths(1).AddDays(-1)     '末日取得
-                gintLockDateEnd = Format(dataetest, "yyyyMMdd")
+                Dim dtLastDate As Date
+                dtLastDate = dtFirstDate.AddMonths(1).AddDays(-1)     '末日取得
+                gintLockDateEnd = Format(dtLastDate, "yyyyMMdd")
             End If
 
             mintHasu = objSystm.mudtSYSTM(0).mintHASU
