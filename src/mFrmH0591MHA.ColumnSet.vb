@@ -123,15 +123,12 @@ Partial Public Class mFrmH0591MHA
                     ' fncGetByCCD returns False, the column 7 value stays.
                     If .mintERR = 0 Then
                         If gudt項目Data(7).intFlag = 0 Then  '値飛ばしFlag
-                            Dim cls顧客名称 As clsKMF.mclsKMF = gobjKMF
                             ' The company is set before the lookup is called.
-                            cls顧客名称.mintKaisya = gintIni会社
+                            gobjKMF.mintKaisya = gintIni会社
 
-                            If cls顧客名称.fncGetByCCD(gudtURTZ(intLine).mlngCCD) = True Then
-                                gudtURTZ(intLine).mlngKYAKU = cls顧客名称.mudtKMF(0).mlngCD
+                            If gobjKMF.fncGetByCCD(gudtURTZ(intLine).mlngCCD) = True Then
+                                gudtURTZ(intLine).mlngKYAKU = gobjKMF.mudtKMF(0).mlngCD
                             End If
-
-                            cls顧客名称 = Nothing
                         End If
                     End If
                     '## 2013.01.15 ADD END --------------------------------------------------------------------------------------------------

@@ -6,7 +6,6 @@ Partial Public Class mFrmH0591MHA
 #Region "入力処理"
 
     Private Sub subＣＳＶ書出処理()
-        Dim strPath As String
         Dim intStatus As Integer
         '
         '''---変数設定
@@ -31,7 +30,6 @@ Partial Public Class mFrmH0591MHA
         gobjCommDB.mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
-        strPath = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
         ' Status 0 means a file was chosen, 1 means cancelled, 2 means the folder was not found,
         ' and any other value means failure.

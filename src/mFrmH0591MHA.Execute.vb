@@ -190,7 +190,6 @@ Partial Public Class mFrmH0591MHA
     Private Function Fnc実行処理() As Boolean
         Dim blnRsp As Boolean = True
 
-        Dim intBuf1 As Integer
         Dim intForCnt As Integer
 
         If gudt項目Data(3).intFlag = 1 Then
@@ -208,10 +207,9 @@ Partial Public Class mFrmH0591MHA
                     ' never set here.
                     For intForCnt = 0 To .mintTenpo_Max - 1
                         If .mudtTENPO_SET(intForCnt).blnTSEL = True Then
-                            intBuf1 = .mudtTENPO_SET(intForCnt).intCd
                             gintTenpo_max = gintTenpo_max + 1
                             ReDim Preserve gintTenpo(gintTenpo_max)
-                            gintTenpo(gintTenpo_max) = intBuf1
+                            gintTenpo(gintTenpo_max) = .mudtTENPO_SET(intForCnt).intCd
                         End If
                     Next intForCnt
 
@@ -622,7 +620,6 @@ Partial Public Class mFrmH0591MHA
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
         gobjCommDB.pfcCSV_Write_Main()
 
-        Dim strFileName As String = gobjCommDB.mstrCSV_Write_File_Name
         FncPDFFile_Out = gobjCommDB.mintCSV_Write_Status
 
         ' The write status picks the message number. If the lookup fails, the previously set

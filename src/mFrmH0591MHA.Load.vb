@@ -125,20 +125,16 @@ Partial Public Class mFrmH0591MHA
         ' Stays 0 when the system table read fails.
         mintHasu = 0
 
-        Dim objSystm As clsSYSTM.mclsSYSTM
+        Call gobjSystm.subシステム_Clear_All()
 
-        objSystm = gobjSystm
-
-        Call objSystm.subシステム_Clear_All()
-
-        objSystm.mudtSYSTM(0).mintKAISYA = gintIni会社
+        gobjSystm.mudtSYSTM(0).mintKAISYA = gintIni会社
 
         'システムテーブル読込
-        blnRet = objSystm.fncシステム_get()
+        blnRet = gobjSystm.fncシステム_get()
 
         If blnRet = True Then
             '2013/12/4 ロック日付取得
-            gintLockDate = objSystm.mudtSYSTM(0).mintURILOCK '売上ロック
+            gintLockDate = gobjSystm.mudtSYSTM(0).mintURILOCK '売上ロック
 
             ' The lock date is taken as yyyyMMdd digits. 0 or fewer than eight characters means
             ' no lock is set: gintLockDate becomes 0 and no month end is worked out.
@@ -163,8 +159,8 @@ Partial Public Class mFrmH0591MHA
                 gintLockDateEnd = Format(dtLastDate, "yyyyMMdd")
             End If
 
-            mintHasu = objSystm.mudtSYSTM(0).mintHASU
-            gintURDENGYO = objSystm.mudtSYSTM(0).mintURDENGYO
+            mintHasu = gobjSystm.mudtSYSTM(0).mintHASU
+            gintURDENGYO = gobjSystm.mudtSYSTM(0).mintURDENGYO
             ' 0 maps to 98, and any other value is lowered by 2, so 10 becomes 8.
             If gintURDENGYO = 0 Then
                 gintURDENGYO = 98
@@ -173,24 +169,18 @@ Partial Public Class mFrmH0591MHA
             End If
         End If
 
-        ' Only the local reference is cleared. gobjSystm keeps its loaded record.
-        objSystm = Nothing
-
         '改善No.643
         gobjSyohn.mintSyohnTenpoLock = 0
-        Dim objName As clsSNAME.mclsSNAME
-        objName = gobjSname
-        objName.mudtSNAME(0).mintKAISYA = gintIni会社
-        objName.mudtSNAME(0).mintMAIN = 999
-        objName.mudtSNAME(0).mlngSUB = 40
+        gobjSname.mudtSNAME(0).mintKAISYA = gintIni会社
+        gobjSname.mudtSNAME(0).mintMAIN = 999
+        gobjSname.mudtSNAME(0).mlngSUB = 40
         '中間テーブル読込
-        blnRet = objName.fncその他名_get()
+        blnRet = gobjSname.fncその他名_get()
         If blnRet = True Then
             ' Convert.ToInt32 on a decimal rounds to the nearest even integer and throws if the
             ' value is out of range.
-            gobjSyohn.mintSyohnTenpoLock = System.Convert.ToInt32(objName.mudtSNAME(0).mdecVALUE1) 'その他名1
+            gobjSyohn.mintSyohnTenpoLock = System.Convert.ToInt32(gobjSname.mudtSNAME(0).mdecVALUE1) 'その他名1
         End If
-        objName = Nothing
 
         '改善No.656
         With gobjSname.mudtSNAME(0)

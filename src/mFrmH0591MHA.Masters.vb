@@ -620,18 +620,11 @@ Partial Public Class mFrmH0591MHA
 
     Private Sub subBUMON_Data_GET(ByVal intline As Integer)
 
-        Dim intBUMONd As Integer
-
-        intBUMONd = gudtURTZ(intline).mintBUMON
-
-        Dim objBUMON As clsBUMON.mclsBUMON
-        objBUMON = gobjBumon
-
-        With objBUMON
+        With gobjBumon
             ' Clearing before the key is set keeps fields from an earlier lookup out of this one.
             Call .sub部門_Clear_All()
             .mudtBUMON(0).mintKAISYA = gintIni会社
-            .mudtBUMON(0).mintCD = intBUMONd
+            .mudtBUMON(0).mintCD = gudtURTZ(intline).mintBUMON
 
             If .fnc部門_get() = True Then
 
@@ -656,20 +649,11 @@ Partial Public Class mFrmH0591MHA
 
     Private Sub subSyohn_Data_GET(ByVal intLine As Integer)
 
-        Dim strTENPOCD As Integer
-        Dim strCD As Long
-
-        strTENPOCD = gudtURTZ(intLine).mintTENPO
-        strCD = gudtURTZ(intLine).mlngJAN
-
-        Dim objSyohn As clsSYOHN.mclsSYOHN
-        objSyohn = gobjSyohn
-
-        With objSyohn
+        With gobjSyohn
             Call .sub商品_Clear_All()
             .mudtSYOHN(0).mintKAISYA = gintIni会社
-            .mudtSYOHN(0).mintTENPO = strTENPOCD
-            .mudtSYOHN(0).mlngCD = strCD
+            .mudtSYOHN(0).mintTENPO = gudtURTZ(intLine).mintTENPO
+            .mudtSYOHN(0).mlngCD = gudtURTZ(intLine).mlngJAN
 
             ' The store-specific item is tried first, then store 0 as the company-wide entry. If
             ' neither exists, the line keeps its imported values.
@@ -829,13 +813,9 @@ Partial Public Class mFrmH0591MHA
         ' happens below when the tax number is not found.
         If intTaxKubn = 2 Then Exit Function
 
-        Dim decTEkey As Decimal
+        Dim decRITU As Decimal
 
-        Dim objTax As clsTAXMF.mclsTAXMF
-
-        objTax = gobjTaxMF
-
-        With objTax
+        With gobjTaxMF
 
             .mintKAISYA = gintIni会社
             .mintCD = intTaxNo
@@ -846,9 +826,9 @@ Partial Public Class mFrmH0591MHA
                 ' strict, so a record dated exactly on the switch date already uses RITU2 and only
                 ' earlier dates use RITU1.
                 If .mintZDATE = 0 Or .mintZDATE > intDate Then
-                    decTEkey = .mdecRITU1
+                    decRITU = .mdecRITU1
                 Else
-                    decTEkey = .mdecRITU2
+                    decRITU = .mdecRITU2
                 End If
 
                 If blnIN Then
@@ -861,7 +841,7 @@ Partial Public Class mFrmH0591MHA
                         .mintInType = intHasu
                         ' The rate reaches the shared tax object as a whole number. CInt rounds
                         ' half to even, so 8.5 would be passed as 8 and 10.5 as 10.
-                        .mintTAX = CInt(decTEkey)
+                        .mintTAX = CInt(decRITU)
                         .subTAXIN()
                     End With
 
@@ -872,7 +852,7 @@ Partial Public Class mFrmH0591MHA
                     With gobj共通TAX
                         .mdecTAXInData = decSouData
                         .mintInType = intHasu
-                        .mintTAX = CInt(decTEkey)
+                        .mintTAX = CInt(decRITU)
                         .subTAXOut()
                     End With
 
