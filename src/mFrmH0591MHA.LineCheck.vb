@@ -298,23 +298,23 @@ Partial Public Class mFrmH0591MHA
     End Function
 
     Private Function FncIN_DENP_Check(ByVal intI As Integer) As Boolean
-        Dim mstrKey(4) As Object
+        Dim objFindVals(4) As Object
         Dim dtrow As DataRow
         Dim mblnFLG As Boolean
 
         mblnFLG = False
 
         With gudtURTZ(intI)
-            mstrKey(0) = .mintSDATE
-            mstrKey(1) = .mintTENPO
-            mstrKey(2) = .mintREGNO
-            mstrKey(3) = .mintKUBN
-            mstrKey(4) = .mintDENP
+            objFindVals(0) = .mintSDATE
+            objFindVals(1) = .mintTENPO
+            objFindVals(2) = .mintREGNO
+            objFindVals(3) = .mintKUBN
+            objFindVals(4) = .mintDENP
 
             ' Rows.Find with a key array needs gdtbDenpErr to have a primary key of these five
             ' columns in this order. The key is stored before the database check, so a slip
             ' rejected there still makes later copies in the file internal duplicates.
-            dtrow = gdtbDenpErr.Rows.Find(mstrKey)
+            dtrow = gdtbDenpErr.Rows.Find(objFindVals)
 
             If dtrow Is Nothing Then
                 dtrow = gdtbDenpErr.NewRow
@@ -371,7 +371,7 @@ Partial Public Class mFrmH0591MHA
 
 
     Private Function FncGYO_Check(ByVal intI As Integer) As Boolean
-        Dim mstrKey(5) As Object
+        Dim objFindVals(5) As Object
         Dim mblnFLG As Boolean
 
         Dim dtrow As DataRow
@@ -385,16 +385,16 @@ Partial Public Class mFrmH0591MHA
         Else
             With gudtURTZ(intI)
 
-                mstrKey(0) = .mintSDATE
-                mstrKey(1) = .mintTENPO
-                mstrKey(2) = .mintREGNO
-                mstrKey(3) = .mintKUBN
-                mstrKey(4) = .mintDENP
-                mstrKey(5) = .mintGYO
+                objFindVals(0) = .mintSDATE
+                objFindVals(1) = .mintTENPO
+                objFindVals(2) = .mintREGNO
+                objFindVals(3) = .mintKUBN
+                objFindVals(4) = .mintDENP
+                objFindVals(5) = .mintGYO
 
 
                 ' The six key values must match the primary key order of gdtbGyoErr.
-                dtrow = gdtbGyoErr.Rows.Find(mstrKey)
+                dtrow = gdtbGyoErr.Rows.Find(objFindVals)
                 If dtrow Is Nothing Then
                     dtrow = gdtbGyoErr.NewRow
                     dtrow("SDATE") = .mintSDATE
@@ -758,22 +758,22 @@ Partial Public Class mFrmH0591MHA
     Private Function FncByte_check(ByVal strData As String, ByVal intByte As Integer, ByVal intnumeric As Integer) As Boolean
         Dim mblnFlg As Boolean      'OK ="True" NG="FALSE"
         Dim intW As Integer
-        Dim decW As Long
+        Dim lngW As Long
 
         mblnFlg = True
 
         If intnumeric = 0 Then
             ' Text length is counted in Shift_JIS bytes, where a full-width character takes two.
             ' Five full-width characters make 10 bytes and fail when intByte is 8.
-            intW = System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(strData)
+            intW = Shift_JIS.GetByteCount(strData)
             If intW > intByte Then
                 mblnFlg = False
             End If
         Else
 
             ' For numbers, intByte is a digit count: intByte 3 gives a maximum of 999.
-            decW = (10 ^ intByte) - 1
-            If CLng(strData) > decW Then
+            lngW = (10 ^ intByte) - 1
+            If CLng(strData) > lngW Then
                 mblnFlg = False
             End If
         End If
@@ -790,7 +790,7 @@ Partial Public Class mFrmH0591MHA
         If intnumeric = 2 Then
             ''前方からのチェック（項番２）
 
-            If Convert.ToDouble(CDec(strData)) > 100 Then
+            If CDec(strData) > 100 Then
                 mblnFlg = False
             End If
 
