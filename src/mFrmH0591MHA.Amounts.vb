@@ -312,7 +312,7 @@ Partial Public Class mFrmH0591MHA
             End If
 
             ' These two totals are recomputed for every line whatever mlngCD is, replacing the
-            ' values from 245 and 248.
+            ' values worked out above from the item record.
             sngBUDUMI_PKEI = fncRound((sngBUDUMI_PKIN * gudtURTZ(intline).mdecKOSU), 0, 0)
             sngBUDUMI_KEI = fncRound(decBUDUMI_KIN * gudtURTZ(intline).mdecKOSU, 0, 0)
 
@@ -443,7 +443,7 @@ Partial Public Class mFrmH0591MHA
                 End If
 
 
-                ' Unlike the cost totals at 231, this total is not rounded.
+                ' Unlike the cost totals SDKEI and SDKEIS, this total is not rounded.
                 If intDKEI_Flag = 0 Then
                     .mdecDKEI = .mdecDKIN * .mdecKOSU
                 End If

@@ -113,7 +113,7 @@ Partial Public Class mFrmH0591MHA
     Private Function Fnc実行後処理_Go() As Boolean
         Dim blnRsp As Boolean = True     'Fncの戻り値
         Dim stfile As System.IO.StreamReader   '読込ファイル
-        Dim ctnrow As Integer = 0
+        Dim intRow As Integer = 0
         Dim strMsg As String
 
         ' The file is read with the system's default ANSI code page, and each line is copied into
@@ -134,10 +134,10 @@ Partial Public Class mFrmH0591MHA
         CntFP.Refresh()
 
         If gint1LineFlag > 0 And gint2LineFlag > 0 Then
-            ctnrow = -2
+            intRow = -2
         Else
             If gint1LineFlag > 0 Or gint2LineFlag > 0 Then
-                ctnrow = -1
+                intRow = -1
             End If
         End If
 
@@ -145,13 +145,13 @@ Partial Public Class mFrmH0591MHA
 
             strMsg = stfile.ReadLine()
 
-            ctnrow = ctnrow + 1
-            If ctnrow > 0 Then
-                If gudtURTZ(ctnrow).mintERR = 0 Then
+            intRow = intRow + 1
+            If intRow > 0 Then
+                If gudtURTZ(intRow).mintERR = 0 Then
                     gobjCommDB.mstrCSV_Write_File_Name = gstrOKFile
                     ' The time is HHmmss but is padded to eight digits, so 9:30:15 is written as
                     ' 00093015.
-                    strMsg = "正常," & Format(ctnrow, "#0") & "," & Format(gudtURTZ(ctnrow).mintSyoriDate, "00000000") & "," & Format(gudtURTZ(ctnrow).mintSyoriTime, "00000000") & "," & strMsg
+                    strMsg = "正常," & Format(intRow, "#0") & "," & Format(gudtURTZ(intRow).mintSyoriDate, "00000000") & "," & Format(gudtURTZ(intRow).mintSyoriTime, "00000000") & "," & strMsg
                     gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strMsg)
 
 
@@ -159,17 +159,17 @@ Partial Public Class mFrmH0591MHA
                     gobjCommDB.mstrCSV_Write_File_Name = gstrNGFile
                     ' mintERR 0 goes to the OK file. 9 marks a line that was never processed. Any
                     ' other value is a processing error.
-                    If gudtURTZ(ctnrow).mintERR = 9 Then
+                    If gudtURTZ(intRow).mintERR = 9 Then
                         ' Commas in the error text are removed so that the message stays a single
                         ' column in the comma-separated output line.
-                        strMsg = "未処理エラー," & Format(ctnrow, "#0") & "," & Replace(gudtURTZ(ctnrow).mstrErr, ",", "") & "," & strMsg
+                        strMsg = "未処理エラー," & Format(intRow, "#0") & "," & Replace(gudtURTZ(intRow).mstrErr, ",", "") & "," & strMsg
                     Else
-                        strMsg = "処理エラー," & Format(ctnrow, "#0") & "," & Replace(gudtURTZ(ctnrow).mstrErr, ",", "") & "," & strMsg
+                        strMsg = "処理エラー," & Format(intRow, "#0") & "," & Replace(gudtURTZ(intRow).mstrErr, ",", "") & "," & strMsg
                     End If
                     gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strMsg)
                 End If
 
-                CntFP.mcntFPintPbar(1) = ctnrow
+                CntFP.mcntFPintPbar(1) = intRow
                 CntFP.cntsubFP_Disp(6)
             End If
 
