@@ -1,4 +1,4 @@
-'定義確認・定義変更・担当者・中止（job 9, 10, 11, 13）
+'定義確認・定義変更・担当者・中止（F9・Shift+F9・Shift+F1・F3）
 Imports H0591MHA
 
 <Collection("画面")>
